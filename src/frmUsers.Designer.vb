@@ -1,0 +1,63 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmUsers
+    Inherits frmBase
+
+    Friend WithEvents monthCalUserUDF As MonthCalendar
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents tabSubPermissions As TabControl
+    Friend WithEvents tabGroups As TabPage
+    Friend WithEvents tabZones As TabPage
+    Friend WithEvents tabTimezones As TabPage
+    Friend WithEvents tabVehicleTypes As TabPage
+    Friend WithEvents splGroupsUsers As SplitContainer
+    Friend WithEvents lstGroupsUsers As ListBox
+    Friend WithEvents Label119 As Label
+    Friend WithEvents lstGroupsUsersSelected As ListBox
+    Friend WithEvents Label118 As Label
+    Friend WithEvents Panel22 As Panel
+    Friend WithEvents btnGroupsUsersRemove As Button
+    Friend WithEvents btnGroupsUsersAdd As Button
+    Friend WithEvents Label173 As Label
+    Friend WithEvents Label172 As Label
+    Friend WithEvents SplitContainer1 As SplitContainer
+    Friend WithEvents SplitContainer2 As SplitContainer
+    Friend WithEvents lstZones As ListBox
+    Friend WithEvents Label1 As Label
+    Friend WithEvents lstUsersZonesTimezones As ListBox
+    Friend WithEvents Label70 As Label
+    Friend WithEvents lstUsersZonesSelected As ListBox
+    Friend WithEvents Label2 As Label
+    Friend WithEvents btnUsersZonesRemove As Button
+    Friend WithEvents btnUsersZonesAdd As Button
+    Friend WithEvents Label8 As Label
+    Friend WithEvents Label9 As Label
+    Friend WithEvents Panel2 As Panel
+    Friend WithEvents SplitContainer4 As SplitContainer
+    Friend WithEvents lstTimezones As ListBox
+    Friend WithEvents Label10 As Label
+    Friend WithEvents lstUserTimezonesSelected As ListBox
+    Friend WithEvents Label11 As Label
+    Friend WithEvents Panel3 As Panel
+    Friend WithEvents btnUserTimezonesRemove As Button
+    Friend WithEvents btnUserTimezonesAdd As Button
+    Friend WithEvents Label12 As Label
+    Friend WithEvents Label13 As Label
+    Friend WithEvents SplitContainer5 As SplitContainer
+    Friend WithEvents lstVehicleTypes As ListBox
+    Friend WithEvents Label17 As Label
+    Friend WithEvents lstUserVehicleTypesSelected As ListBox
+    Friend WithEvents Label18 As Label
+    Friend WithEvents Panel4 As Panel
+    Friend WithEvents btnUserVehicleTypesRemove As Button
+    Friend WithEvents btnUserVehicleTypesAdd As Button
+    Friend WithEvents Label19 As Label
+    Friend WithEvents Label20 As Label
+    Friend WithEvents Panel1 As Panel
+    Friend WithEvents cboUserZone As ComboBox
+    Friend WithEvents cboUserTimezone As ComboBox
+    Friend WithEvents cboGender As ComboBox
+    Friend WithEvents lblGender As Label
+    Friend WithEvents grbLastAccess As GroupBox
+    Friend WithEvents txtEmpJobTitle As TextBox
+    Friend WithEvents Label21 As Label
+End Class
