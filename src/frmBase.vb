@@ -19,6 +19,11 @@ Public MustInherit Class frmBase
     Protected m_ID As Integer
     Protected m_bRecordLoading As Boolean
     Protected m_lstControlsToValidate As New List(Of KeyValuePair(Of Control, Control))
+    ' Reference lists the record forms load in LoadFormData and fill their lists from.
+    Protected m_lstReaders As List(Of BaseData) = Nothing
+    Protected m_lstTimezones As List(Of BaseData) = Nothing
+    Protected m_lstZones As List(Of BaseData) = Nothing
+    Protected m_lstHolidays As List(Of BaseData) = Nothing
 
     Public Event RecordIsDirty() Implements iCRUDInterface.RecordIsDirty
     Public Event NavigateToRecord(XPEType As modXPEModelDataTypes.ApplicationDataTypes, ID As Integer, PreviousRecord As BaseData) Implements iCRUDInterface.NavigateToRecord

@@ -16,6 +16,7 @@ Public Class frmGroups
     Dim m_lstGroupZonesSelected As New List(Of BaseData)
     Dim m_lstGroupHolidaysSelected As New List(Of BaseData)
     Dim m_lstGroupDependencies As New List(Of BaseData)
+    Dim m_groupData As GroupData = Nothing
 
 #End Region
 

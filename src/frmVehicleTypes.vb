@@ -7,7 +7,7 @@ Imports XPressEntry
 Public Class frmVehicleTypes : Inherits frmBase
 
     Private m_vehicleTypeData As VehicleTypeData
-    Private _tabCancellationToken As CancellationTokenProxy = Nothing
+    Private _tabCancellationToken As OperationContextCollection = Nothing
 
     Public Sub New(ByVal api As IXPressEntryAPI, thisParentForm As frmAddEditInfo, ByVal settings As ApplicationSettingsBase)
         MyBase.New(api, thisParentForm, settings)
@@ -33,7 +33,7 @@ Public Class frmVehicleTypes : Inherits frmBase
     End Sub
 
 
-    Public Overrides Async Function LoadFormData(cancellationToken As CancellationTokenProxy) As Task(Of ErrorResult)
+    Public Overrides Async Function LoadFormData(cancellationToken As OperationContextCollection) As Task(Of ErrorResult)
         _tabCancellationToken = cancellationToken
         ' Pairs the name box with its label for VerifyData.
         m_lstControlsToValidate.Add(New KeyValuePair(Of Control, Control)(txtName, lblName))

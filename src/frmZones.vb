@@ -1,5 +1,5 @@
-Imports Telaeris.Models
-Imports Telaeris.Forms
+Imports Ralvaria.Models
+Imports Ralvaria.Forms
 
 ''' <summary>
 ''' Editor for a single zone record. frmBase calls these overrides to load, clear, read back,
@@ -10,6 +10,7 @@ Public Class frmZones
     Private m_zoneData As ZoneData = Nothing
     Private m_lstZones As List(Of BaseData) = Nothing
     Private m_lstReaders As List(Of BaseData) = Nothing
+    Private m_lstDoors As List(Of BaseData) = Nothing
 
     Sub New(api As XPressEntry.IXPressEntryAPI, thisParentForm As frmAddEditInfo, settings As Configuration.ApplicationSettingsBase)
         MyBase.New(api, thisParentForm, settings)
@@ -66,12 +67,12 @@ Public Class frmZones
 
         ' The blank entry at index 0 has id -1, so "no parent" can be picked and matches the -1
         ' that GetData stores.
-        cboParentZone.Items.Add(New Telaeris.Forms.ItemWithID("", -1))
+        cboParentZone.Items.Add(New Ralvaria.Forms.ItemWithID("", -1))
         If m_lstZones IsNot Nothing Then
             For Each zoneChild As ZoneData In m_lstZones
                 ' The zone being edited is left out, so it cannot be chosen as its own parent.
                 If zd Is Nothing OrElse zoneChild.id <> zd.id Then
-                    cboParentZone.Items.Add(New Telaeris.Forms.ItemWithID(zoneChild.name, zoneChild.id))
+                    cboParentZone.Items.Add(New Ralvaria.Forms.ItemWithID(zoneChild.name, zoneChild.id))
                 End If
             Next
         End If
@@ -120,7 +121,7 @@ Public Class frmZones
             ' The list must be rebuilt before the selection is set, because populateParentZone
             ' clears the items.
             populateParentZone(m_zoneData)
-            Telaeris.Forms.ItemWithID.SetComboEntry(cboParentZone, m_zoneData.parent_zone_id, False)
+            Ralvaria.Forms.ItemWithID.SetComboEntry(cboParentZone, m_zoneData.parent_zone_id, False)
             chkZoneIsOutside.Checked = m_zoneData.zone_outside
             chkZoneIsMusterPoint.Checked = m_zoneData.is_muster_point
             chkZoneIsHazardArea.Checked = m_zoneData.is_hazard_area
@@ -183,7 +184,7 @@ Public Class frmZones
         m_zoneData.description = txtZoneDescription.Text
 
         If cboParentZone.SelectedIndex > -1 Then
-            m_zoneData.parent_zone_id = Telaeris.Forms.ItemWithID.GetComboIDValue(cboParentZone, Nothing)
+            m_zoneData.parent_zone_id = Ralvaria.Forms.ItemWithID.GetComboIDValue(cboParentZone, Nothing)
         Else
             ' -1 is the same id as the blank entry, so an empty selection and the blank entry save
             ' the same way.
@@ -211,7 +212,7 @@ Public Class frmZones
         If Not VerifyNameLength(lt, txtZoneName, sErr, 255) Then Return False
 
         If bIsGood Then
-            bIsGood = VerifyDuplicate(m_zoneData, Telaeris.Models.modXPEModelDataTypes.ApplicationDataTypes.Zone, "name", txtZoneName.Text, sErr)
+            bIsGood = VerifyDuplicate(m_zoneData, Ralvaria.Models.modXPEModelDataTypes.ApplicationDataTypes.Zone, "name", txtZoneName.Text, sErr)
         End If
 
         If String.IsNullOrEmpty(txtZoneName.Text) Then
@@ -227,8 +228,8 @@ Public Class frmZones
         Return bIsGood
     End Function
 
-    Public Overrides Function GetApplicationDataType() As Telaeris.Models.modXPEModelDataTypes.ApplicationDataTypes
-        Return Telaeris.Models.modXPEModelDataTypes.ApplicationDataTypes.Zone
+    Public Overrides Function GetApplicationDataType() As Ralvaria.Models.modXPEModelDataTypes.ApplicationDataTypes
+        Return Ralvaria.Models.modXPEModelDataTypes.ApplicationDataTypes.Zone
     End Function
 
     Public Overrides Function GetDataTypeName() As String
