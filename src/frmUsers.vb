@@ -12,6 +12,11 @@ Imports System.Security.Cryptography
 Imports Ralvaria.RFID
 Imports System.Text.RegularExpressions
 Imports Ralvaria.Authentication
+Imports Ralvaria.Forms
+Imports Ralvaria.Utilities.Logging
+Imports Ralvaria.Forms.modImageProcessing
+Imports System.Threading
+Imports Ralvaria.Models.modXPEModelDataTypes
 
 Partial Public Class frmUsers
     Inherits frmBase
@@ -90,4 +95,990 @@ Partial Public Class frmUsers
 
         Return True
     End Function
+
+    ''' <summary>
+    ''' Filter fields for the record list. The first two join the names, so a full name typed in
+    ''' either order can match.
+    ''' </summary>
+    Public Overrides Function getFilterFields() As List(Of String)
+        Return {
+        "first_name + ' ' + last_name",
+        "last_name + ', ' + first_name",
+        "employee_no",
+        "last_name",
+        "first_name"}.ToList()
+    End Function
+
+    ''' <summary>
+    ''' Stamps every pending dependency with parentId and collects them in m_lstUserDependencies,
+    ''' which is returned. If that list is Nothing, nothing is stamped and Nothing is returned.
+    ''' </summary>
+    Public Overrides Function getDependencyList(parentId As Integer) As List(Of BaseData)
+        Try
+            If m_lstUserDependencies IsNot Nothing Then
+                If m_lstBadges IsNot Nothing Then
+                    For Each oBadge As BadgeData In m_lstBadges
+                        oBadge.user_id = parentId
+                    Next
+
+                    m_lstUserDependencies.AddRange(m_lstBadges)
+                End If
+
+                If m_lstVehicleTypesUsers IsNot Nothing Then
+                    For Each oUserVehicleTypeData As UserVehicleTypeData In m_lstVehicleTypesUsers
+                        oUserVehicleTypeData.user_id = parentId
+                    Next
+
+                    m_lstUserDependencies.AddRange(m_lstVehicleTypesUsers)
+                End If
+
+                If m_lstGroupUsers IsNot Nothing Then
+                    For Each oGroupUserData As GroupUserData In m_lstGroupUsers
+                        oGroupUserData.user_id = parentId
+                    Next
+
+                    m_lstUserDependencies.AddRange(m_lstGroupUsers)
+                End If
+
+                If m_lstZonesUsers IsNot Nothing Then
+                    For Each oUserZoneData As UserZoneData In m_lstZonesUsers
+                        oUserZoneData.user_id = parentId
+                    Next
+
+                    m_lstUserDependencies.AddRange(m_lstZonesUsers)
+                End If
+
+                If m_lstTimezoneUsers IsNot Nothing Then
+                    For Each oTimezoneUserData As TimezonesUserData In m_lstTimezoneUsers
+                        oTimezoneUserData.user_id = parentId
+                    Next
+
+                    m_lstUserDependencies.AddRange(m_lstTimezoneUsers)
+                End If
+
+                If m_lstUserUDFs IsNot Nothing Then
+                    For Each oUserUdf As UsersUDFsData In m_lstUserUDFs
+                        oUserUdf.user_id = parentId
+                    Next
+
+                    m_lstUserDependencies.AddRange(m_lstUserUDFs)
+                End If
+
+                If m_picture IsNot Nothing Then
+                    m_picture.user_id = parentId
+                    m_lstUserDependencies.Add(m_picture)
+                End If
+
+                If m_login IsNot Nothing Then
+                    m_login.user_id = parentId
+                    m_lstUserDependencies.Add(m_login)
+                End If
+            End If
+        Catch ex As Exception
+            DatabaseLogger.AddToDatabaseLog("Error in assigning parent_id to dependencies " & ex.Message, LOG_TYPE.ERROR, LOG_SOURCE.CLIENT)
+        End Try
+
+        Return m_lstUserDependencies
+    End Function
+
+
+    Public Overrides Sub UpdateSettings(settings As cSettingsVariables)
+        m_Settings = settings
+        ' Only settings reported as changed are reapplied. If nothing is reported, no label
+        ' changes.
+        Dim htUpdates As Hashtable = m_Settings.GetChangedSettings()
+
+        If htUpdates IsNot Nothing Then
+            If htUpdates.ContainsKey("NCZone") Then
+                lblUserCurrentZoneTimestamp.Text = m_Settings.NCZone & GetLocalizedResource("frmMain_6548__Entry_NA")
+            End If
+
+            If htUpdates.ContainsKey("NCFirstName") Then
+                ' An empty name setting falls back to the built-in English label.
+                If m_Settings.NCFirstName <> "" Then
+                    lblFirstName.Text = m_Settings.NCFirstName
+                Else
+                    lblFirstName.Text = "First Name"
+                End If
+            End If
+
+            If htUpdates.ContainsKey("NCLastName") Then
+                If m_Settings.NCLastName <> "" Then
+                    lblLastName.Text = m_Settings.NCLastName
+                Else
+                    lblLastName.Text = "Last Name"
+                End If
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Returns the index of the first profile flagged is_default, or -1 if none is.
+    ''' </summary>
+    Private Function GetDefaultProfileIndex() As Integer
+        For iCnt = 0 To cboUserProfiles.Items.Count - 1
+            Dim iwid As ItemWithIDAndObject = CType(cboUserProfiles.Items(iCnt), ItemWithIDAndObject)
+
+            If iwid IsNot Nothing AndAlso iwid.oObject IsNot Nothing AndAlso iwid.oObject.is_default Then
+                Return iCnt
+            End If
+        Next
+
+        Return -1
+    End Function
+
+    Public Overrides Sub ClearFields()
+        ' -1 marks the form as holding a new record.
+        m_ID = -1
+
+        ClearDataFields(Me)
+        ClearUserDependencies()
+
+        ' Capture is torn down only when its panel is showing.
+        If pnlImageCapture.Visible Then
+            CaptureImageDestroy()
+        End If
+
+        setImageIntoPicRect(My.Resources.blank_face, picEmp, m_picEmpRect)
+        MonthCalendarSelector.Hide()
+        dgvBadges.Rows.Clear()
+        UpdateUserBadgeCountLabel()
+
+        m_bImageChanged = False
+        ' Stays True until the end of this method so dtp_ValueChanged leaves the picker formats
+        ' alone while fields are reset.
+        m_bRecordLoading = True
+        lblUserCurrentZoneTimestamp.Text = m_Settings.NCZone & GetLocalizedResource("frmMain_6548__Entry_NA")
+
+        If cboCompanies.Items.Count = 1 Then
+            cboCompanies.SelectedIndex = 0
+        End If
+
+        cboCurrentZone.SelectedIndex = -1
+        cboUserZone.SelectedIndex = -1
+        cboUserTimezone.SelectedIndex = -1
+        cboGender.SelectedIndex = -1
+
+        lstGroupsUsersSelected.Items.Clear()
+        lstUsersZonesSelected.Items.Clear()
+        lstUserTimezonesSelected.Items.Clear()
+        lstUserVehicleTypesSelected.Items.Clear()
+        cboUserClientSettings.SelectedIndex = -1
+        tabUserImageAndFP.SelectedIndex = 0
+        tabUserFinger.Text = "FP"
+
+        ' Disposing releases the bitmap's GDI handle. Setting Nothing stops the box from drawing a
+        ' disposed image.
+        If picFP1.Image IsNot Nothing Then
+            picFP1.Image.Dispose()
+            picFP1.Image = Nothing
+        End If
+
+        txtFp1ID.Text = ""
+        btnDeleteFp.Enabled = False
+        btnEnroll.Enabled = False
+        btnNextFP.Enabled = False
+        btnPrevFP.Enabled = False
+        btnVerify.Enabled = False
+
+        txtEmpHostName.Text = ""
+        cboUserWatchList.SelectedIndex = -1
+        cboCompanies.SelectedIndex = -1
+        ' -1 leaves the combo empty when no profile is the default.
+        cboUserProfiles.SelectedIndex = GetDefaultProfileIndex()
+
+        ResetDTP(dtpUserStartDate)
+        ResetDTP(dtpUserEndDate)
+
+        ' -1 means no fingerprint is selected.
+        m_iSelectedFingerprint = -1
+        lstUserFingerprints = New List(Of FingerprintData)
+
+        dgvBadges.Rows.Clear()
+        dgvUsersZones.Rows.Clear()
+        dgvUsersTimezones.Rows.Clear()
+
+        If pnlImageCapture.Visible Then
+            CaptureImageDestroy()
+        End If
+
+        If picEmp.Image IsNot Nothing Then
+            picEmp.Image.Dispose()
+            picEmp.Image = Nothing
+        End If
+
+        btnViewLogin.Visible = False
+        m_bRecordLoading = False
+    End Sub
+
+    Public Overrides Sub SetFocus()
+        txtFirstName.Focus()
+    End Sub
+
+    ''' <summary>
+    ''' Current badges are read back from the service and sent to the readers for update. Removed
+    ''' badges are sent by badge_no only.
+    ''' </summary>
+    Public Overrides Sub PostSave()
+        Dim BadgeListToUpdate As New List(Of BadgeData)
+        ' deleted_at IS NULL keeps soft-deleted badges out of the update list.
+        Dim where As String = " deleted_at IS NULL" _
+            & " AND user_id=" & m_ID
+
+        Dim sortby As String = ""
+        Dim oBadges As List(Of BaseData) = m_cXPEAPIService.FindDataObjects(ApplicationDataTypes.badges, where, -1, -1, "", sortby, "")
+
+        For Each oBadge As BadgeData In oBadges
+            BadgeListToUpdate.Add(oBadge)
+        Next
+
+        Dim regDelBadges As New List(Of String)
+
+        ' Only BadgeData among the removed dependencies reaches the readers.
+        If DependenciesRemoved.Count > 0 Then
+            For Each oBaseData As BaseData In DependenciesRemoved
+                If TypeOf (oBaseData) Is BadgeData Then
+                    regDelBadges.Add(CType(oBaseData, BadgeData).badge_no)
+                End If
+            Next
+        End If
+
+        m_cXPEAPIService.RFID_NotifyReadersToUpdatePersonel(BadgeListToUpdate, regDelBadges)
+    End Sub
+
+    ''' <summary>
+    ''' Lists are emptied, not set to Nothing, so FillListsFromDependencies can add to them again.
+    ''' </summary>
+    Private Sub ClearUserDependencies()
+        If m_lstBadges IsNot Nothing Then
+            m_lstBadges.Clear()
+        End If
+
+        If m_lstGroupUsers IsNot Nothing Then
+            m_lstGroupUsers.Clear()
+        End If
+
+        If m_lstTimezoneUsers IsNot Nothing Then
+            m_lstTimezoneUsers.Clear()
+        End If
+
+        If m_lstZonesUsers IsNot Nothing Then
+            m_lstZonesUsers.Clear()
+        End If
+
+        If m_lstVehicleTypesUsers IsNot Nothing Then
+            m_lstVehicleTypesUsers.Clear()
+        End If
+
+        If m_lstUserUDFs IsNot Nothing Then
+            m_lstUserUDFs.Clear()
+        End If
+
+        If m_lstUserDependencies IsNot Nothing Then
+            m_lstUserDependencies.Clear()
+        End If
+
+        ' Clearing this means PostSave reports only removals made since this record was loaded or
+        ' cleared.
+        DependenciesRemoved.Clear()
+        m_SelectedUserData = Nothing
+        m_selectedUserProfileData = Nothing
+        m_userLastZone = Nothing
+        m_login = Nothing
+        m_bChangingPassword = False
+        m_hostData = Nothing
+        m_picture = Nothing
+    End Sub
+
+    Private Sub ResetDTP(dtp As DateTimePicker)
+        If dtp IsNot Nothing Then
+            dtp.Value = Date.Now
+            ' Tag holds UTC now while Value holds local now, the same split LoadRecord uses.
+            dtp.Tag = Date.UtcNow
+            dtp.Checked = False
+            ' A DateTimePicker cannot be empty, so Checked False plus a single-space format makes
+            ' it show blank.
+            dtp.CustomFormat = " "
+        End If
+    End Sub
+
+    Public Overrides Function LoadRecord(bd As BaseData, ByRef sErr As String) As Boolean
+        Dim bRes As Boolean = True
+
+        ' A null record leaves the form as it is and counts as success.
+        If bd Is Nothing Then
+            m_bRecordLoading = False
+            Return bRes
+        End If
+
+        Try
+            ' Clearing first keeps dependencies of the previous record out of this one.
+            ClearUserDependencies()
+            m_SelectedUserData = CType(bd, UserData)
+            m_ID = bd.id
+
+            If m_SelectedUserData.lstDependencies IsNot Nothing Then
+                If m_SelectedUserData.lstDependencies.Count > 0 Then
+                    FillListsFromDependencies(m_SelectedUserData.lstDependencies)
+                End If
+            End If
+
+            ' The last-zone dependency replaces the occupancy that came with the user.
+            If m_userLastZone IsNot Nothing Then
+                m_SelectedUserData.user_occupancy = m_userLastZone
+            End If
+
+            ' These writes go through user_occupancy, so it must be set whenever a lookup runs.
+            ' Otherwise the outer Catch reports the whole load as failed.
+            If m_SelectedUserData.last_seen_reader_id > 0 AndAlso String.IsNullOrEmpty(m_SelectedUserData.last_seen_reader_name) Then
+                m_SelectedUserData.user_occupancy.last_seen_reader_name = cSharedClientHelpers.GetReaderNameFromID(m_cXPEAPIService, m_SelectedUserData.last_seen_reader_id)
+            End If
+
+            If m_SelectedUserData.current_zone_id > 0 AndAlso String.IsNullOrEmpty(m_SelectedUserData.current_zone) Then
+                m_SelectedUserData.user_occupancy.current_zone = cSharedClientHelpers.GetCurrentZoneFromID(m_cXPEAPIService, m_SelectedUserData.current_zone_id)
+            End If
+
+            ' A failed check is logged, but the rest of the record still loads and the method
+            ' returns False.
+            bRes = CheckDbAndDrawingViewer(sErr)
+
+            If Not bRes Then
+                DatabaseLogger.AddToDatabaseLog(sErr, LOG_TYPE.ERROR, LOG_SOURCE.CLIENT)
+            End If
+
+            m_bImageChanged = False
+            btnViewEmpHistory.Show()
+            pnlNewUserBadge.Hide()
+            pnlUserBadges.Show()
+            txtNewUserBadgeNo.Text = ""
+            nudNewBadgeFacilityCode.Value = 1
+
+            If m_Settings IsNot Nothing Then
+                grbUserWatchList.Visible = m_Settings.BWatchLists
+            End If
+
+            CancelSnap()
+            txtFirstName.Text = m_SelectedUserData.first_name
+            txtLastName.Text = m_SelectedUserData.last_name
+            txtMI.Text = m_SelectedUserData.mi
+            ItemWithID.SetComboEntry(cboGender, CInt(IIf(String.IsNullOrEmpty(m_SelectedUserData.gender), -1, m_SelectedUserData.gender)), False)
+            ItemWithID.SetComboEntry(cboCompanies, m_SelectedUserData.company_id, False)
+            m_picEmpRect = New Rectangle(m_picLeft, m_picTop, m_picWidth, m_picHeight)
+
+            ' When the hosting form's type name contains mainref, badge updates are allowed
+            ' without asking LoggedInUser.
+            If m_parentForm.m_Parent IsNot Nothing AndAlso m_parentForm.m_Parent.GetType().ToString().Contains(mainref) Then
+                m_bAllowUpdateBadge = True
+            Else
+                m_bAllowUpdateBadge = LoggedInUser.GetAllowUpdateBadge()
+            End If
+
+            ItemWithID.SetComboEntry(cboCurrentZone, m_SelectedUserData.current_zone_id, False)
+
+            If m_Settings IsNot Nothing AndAlso m_Settings.NCFirstName <> "" Then
+                lblFirstName.Text = m_Settings.NCFirstName
+            Else
+                lblFirstName.Text = "First Name"
+            End If
+
+            If m_Settings IsNot Nothing AndAlso m_Settings.NCLastName <> "" Then
+                lblLastName.Text = m_Settings.NCLastName
+            Else
+                lblLastName.Text = "Last Name"
+            End If
+
+            Dim sCurrentZone As String = m_SelectedUserData.current_zone
+
+            If Not String.IsNullOrEmpty(sCurrentZone) Then
+                lblUserCurrentZoneTimestamp.Text = m_Settings.NCZone & ": " _
+                    & sCurrentZone & " - " & m_SelectedUserData.GetCurrentZoneTimestampAsLocalTime(m_Settings.TimestampDisplayFormat)
+            Else
+                lblUserCurrentZoneTimestamp.Text = m_Settings.NCZone & ": "
+            End If
+
+            lblUserLastSeenReader.Text = "Reader: " & m_SelectedUserData.last_seen_reader_name
+
+            If m_SelectedUserData.last_form_field_response.HasValue Then
+                lblUserLastFormFieldResponse.Visible = True
+                lblUserLastFormFieldResponse.Text = "Form Field Response: " & m_SelectedUserData.last_form_field_response.Value.ToLocalTime.ToString
+            Else
+                lblUserLastFormFieldResponse.Visible = False
+            End If
+
+            chkUserIsVisitor.Checked = m_SelectedUserData.is_visitor
+            chkUserIsHost.Checked = m_SelectedUserData.is_host
+            lblEmpHostName.Visible = chkUserIsVisitor.Checked
+            txtEmpHostName.Visible = chkUserIsVisitor.Checked
+
+            ' host_name comes from the host dependency. If no host record came with the user, it
+            ' is blanked.
+            If m_SelectedUserData.host_id > 0 Then
+                If m_hostData IsNot Nothing Then
+                    m_SelectedUserData.host_name = m_hostData.full_name
+                Else
+                    m_SelectedUserData.host_name = ""
+                End If
+
+                txtEmpHostName.Text = m_SelectedUserData.host_name
+            End If
+
+            Dim iSelectIndex As Integer = 0
+            Dim bFound As Boolean = False
+
+            For Each iwid As ItemWithID In cboUserProfiles.Items
+                If iwid.ID = m_SelectedUserData.user_profile_id Then
+                    cboUserProfiles.SelectedIndex = iSelectIndex
+                    bFound = True
+                    Exit For
+                End If
+
+                iSelectIndex += 1
+            Next
+
+            ' A profile ID not in the list leaves the combo empty rather than on the first entry.
+            If Not bFound Then
+                cboUserProfiles.SelectedIndex = -1
+            End If
+
+            txtEmpEmail.Text = m_SelectedUserData.email
+            txtEmpPhone.Text = m_SelectedUserData.telephone
+            txtEmployeeID.Text = m_SelectedUserData.employee_no
+            txtEmpAddress1.Text = m_SelectedUserData.address_line_1
+            txtEmpAddress2.Text = m_SelectedUserData.address_line_2
+            txtEmpCellPhone.Text = m_SelectedUserData.telephone_cell
+            txtEmpCity.Text = m_SelectedUserData.address_city
+            txtEmpZipcode.Text = m_SelectedUserData.address_zip
+            txtEmpState.Text = m_SelectedUserData.state
+            txtEmpJobTitle.Text = m_SelectedUserData.job_title
+
+            Try
+                ' start_date is nullable. Comparing Nothing gives Nothing, which If treats as
+                ' False, so a missing date also takes the ResetDTP branch. Dates up to 1 Feb 1970
+                ' are shown as no date as well.
+                If m_SelectedUserData.start_date > New Date(1970, 2, 1) Then
+                    Dim msd As Date = m_SelectedUserData.start_date.Value
+                    ' Setting Value outside MinDate..MaxDate throws, so an out-of-range date
+                    ' blanks the picker instead.
+                    If msd > dtpUserStartDate.MinDate AndAlso msd < dtpUserStartDate.MaxDate Then
+                        dtpUserStartDate.Checked = True
+                        dtpUserStartDate.Value = msd.ToLocalTime
+                        dtpUserStartDate.CustomFormat = m_Settings.TimestampDisplayFormat
+                        ' Tag keeps the date as stored, while Value shows it converted to local
+                        ' time.
+                        dtpUserStartDate.Tag = msd
+                    Else
+                        ResetDTP(dtpUserStartDate)
+                    End If
+                Else
+                    ResetDTP(dtpUserStartDate)
+                End If
+            Catch ex As Exception
+                ' A start-date error only sets sErr. Loading continues and bRes is not changed by
+                ' it.
+                sErr = "Error In user start_date" & ex.Message
+            End Try
+
+            Try
+                ' Same rules as start_date.
+                If m_SelectedUserData.end_date > New Date(1970, 2, 1) Then
+                    Dim sed As Date = m_SelectedUserData.end_date.Value
+                    If sed > dtpUserEndDate.MinDate AndAlso sed < dtpUserEndDate.MaxDate Then
+                        dtpUserEndDate.Value = sed.ToLocalTime
+                        dtpUserEndDate.Checked = True
+                        dtpUserEndDate.CustomFormat = m_Settings.TimestampDisplayFormat
+                        dtpUserEndDate.Tag = sed
+                    Else
+                        ResetDTP(dtpUserEndDate)
+                    End If
+                Else
+                    ResetDTP(dtpUserEndDate)
+                End If
+            Catch ex As Exception
+            End Try
+
+            If cboUserProfiles.SelectedItem IsNot Nothing Then
+                m_selectedUserProfileData = CType(CType(cboUserProfiles.SelectedItem, ItemWithIDAndObject).oObject, UserProfileData)
+            End If
+
+            ItemWithID.SetComboEntry(cboUserWatchList, m_SelectedUserData.watch_list_id, False)
+
+            If Not String.IsNullOrEmpty(bd.external_id) AndAlso Not m_Settings.BAllowEditingExternalData Then
+                btnPicChange.Enabled = False
+            End If
+
+            ' A record with deleted_at set keeps its profile locked.
+            cboUserProfiles.Enabled = String.IsNullOrEmpty(m_SelectedUserData.deleted_at)
+
+            If LoggedInUser.CanEdit = False Then
+                m_parentForm.DisableTabControls(m_parentForm.tcCrud.SelectedTab)
+                m_parentForm.btnAddNew.Enabled = False
+            Else
+                If String.IsNullOrEmpty(m_SelectedUserData.deleted_at) Then
+                    ' And binds tighter than OrElse, so the tabs are enabled when the record has
+                    ' no external_id, or when it has one and editing external data is allowed.
+                    If Not String.IsNullOrEmpty(m_SelectedUserData.external_id) AndAlso m_Settings.BAllowEditingExternalData OrElse String.IsNullOrEmpty(m_SelectedUserData.external_id) Then
+                        m_parentForm.EnableTabControls(m_parentForm.tcCrud.SelectedTab)
+                    End If
+
+                    If m_parentForm.btnAddNew.Enabled = False Then
+                        m_parentForm.btnAddNew.Enabled = True
+                    End If
+                End If
+            End If
+
+            If LoggedInUser.IsAdmin Then
+                btnViewLogin.Visible = True
+            End If
+
+            If m_login IsNot Nothing Then
+                btnViewLogin.Text = "View Login"
+            Else
+                btnViewLogin.Text = "Create Login"
+            End If
+
+            ' The logged-in user cannot change the profile on their own record.
+            If LoggedInUser.UserID = m_SelectedUserData.id Then
+                cboUserProfiles.Enabled = False
+            End If
+
+            PopulatePictureFromServer()
+            fillBadgeGrid()
+            fillZoneUsersSelected()
+            fillTimezoneUsersSelected(bd)
+            fillGroupUsersSelected(bd)
+            fillVehicleTypesSelected(bd)
+            fillUsersUDFs(bd)
+        Catch ex As Exception
+            m_bRecordLoading = False
+            sErr = ex.Message
+            bRes = False
+            DatabaseLogger.AddToDatabaseLog("Error Loading User Record : " & ex.Message, LOG_TYPE.ERROR, LOG_SOURCE.CLIENT)
+        End Try
+
+        ' Cleared on every path, including a failed load.
+        m_bRecordLoading = False
+        Return (bRes)
+    End Function
+
+    Private Sub dtp_ValueChanged(sender As Object, e As EventArgs)
+        ' Skipped while a record is loading or clearing, because those paths set CustomFormat
+        ' themselves.
+        If Not m_bRecordLoading Then
+            If dtpUserStartDate.Checked AndAlso dtpUserStartDate.Value > Date.MinValue AndAlso dtpUserStartDate.Value < Date.MaxValue Then
+                dtpUserStartDate.CustomFormat = m_Settings.TimestampDisplayFormat
+            Else
+                dtpUserStartDate.CustomFormat = " "
+            End If
+
+            If dtpUserEndDate.Checked AndAlso dtpUserEndDate.Value > Date.MinValue AndAlso dtpUserEndDate.Value < Date.MaxValue Then
+                dtpUserEndDate.CustomFormat = m_Settings.TimestampDisplayFormat
+            Else
+                dtpUserEndDate.CustomFormat = " "
+            End If
+        End If
+    End Sub
+
+    Private Sub FillListsFromDependencies(lstDependencies As List(Of BaseDataDependency))
+        For Each bdd As BaseDataDependency In lstDependencies
+            ' Is a BaseDataDependency so data field IS BaseData object
+            Dim t As Type = bdd.data.GetType
+            ' Types are matched exactly, so a subclass matches no branch, and unknown types are
+            ' dropped. For picture, host, last zone and login, a later entry replaces an earlier
+            ' one. The lists must already exist, since Add is called on them directly.
+            If t = BaseData.GetTypeFromApplicationDataType(ApplicationDataTypes.badges) Then
+                m_lstBadges.Add(bdd.data)
+            ElseIf t = BaseData.GetTypeFromApplicationDataType(ApplicationDataTypes.usersZones) Then
+                m_lstZonesUsers.Add(bdd.data)
+            ElseIf t = BaseData.GetTypeFromApplicationDataType(ApplicationDataTypes.groupsUsers) Then
+                m_lstGroupUsers.Add(bdd.data)
+            ElseIf t = BaseData.GetTypeFromApplicationDataType(ApplicationDataTypes.timezonesUsers) Then
+                m_lstTimezoneUsers.Add(bdd.data)
+            ElseIf t = BaseData.GetTypeFromApplicationDataType(ApplicationDataTypes.usersUDFs) Then
+                m_lstUserUDFs.Add(bdd.data)
+            ElseIf t = BaseData.GetTypeFromApplicationDataType(ApplicationDataTypes.picture) Then
+                m_picture = CType(bdd.data, PictureData)
+            ElseIf t = BaseData.GetTypeFromApplicationDataType(ApplicationDataTypes.host) Then
+                m_hostData = CType(bdd.data, UserData)
+            ElseIf t = BaseData.GetTypeFromApplicationDataType(ApplicationDataTypes.last_zone) Then
+                m_userLastZone = CType(bdd.data, UserLastZoneData)
+            ElseIf t = BaseData.GetTypeFromApplicationDataType(ApplicationDataTypes.logins) Then
+                m_login = CType(bdd.data, LoginData)
+            ElseIf t = BaseData.GetTypeFromApplicationDataType(ApplicationDataTypes.vehicleTypesUsers) Then
+                m_lstVehicleTypesUsers.Add(bdd.data)
+            End If
+        Next
+    End Sub
+    ''' <summary>
+    ''' Adds each selected group the user does not already have. The same GroupUserData object goes
+    ''' into both the selected list box and m_lstGroupUsers, so the two stay paired.
+    ''' </summary>
+    Private Sub btnGroupsUsersAdd_Click(sender As Object, e As EventArgs)
+        Try
+            ' SelectedIndex is -1 when nothing is selected. Then nothing is added and the record
+            ' is not marked dirty.
+            If lstGroupsUsers.SelectedIndex >= 0 Then
+
+                For Each item As Ralvaria.Forms.ItemWithID In lstGroupsUsers.SelectedItems
+
+                    If CType(m_lstGroupUsers.Find(Function(gu) gu.group_id = item.ID), GroupData) Is Nothing Then
+
+                        Dim oGroupUser As New GroupUserData()
+                        oGroupUser.user_id = m_ID
+                        Dim sName As String = item.Name
+                        Dim bi As Integer = item.ID
+
+                        oGroupUser.group_id = bi
+
+                        ' Every new link is shown with "-1" as its item ID.
+                        lstGroupsUsersSelected.Items.Add(New ItemWithIDAndBaseData(sName, CStr(-1), oGroupUser))
+
+                        m_lstGroupUsers.Add(oGroupUser)
+                    End If
+                Next
+
+                ' This runs once per click, even when every selected group was already assigned
+                ' and nothing was added.
+                RecordIsDirtySub()
+            End If
+        Catch ex As Exception
+            ' Errors are only logged. Items added before the failure stay in both the list box and
+            ' m_lstGroupUsers.
+            DatabaseLogger.AddToDatabaseLog("Error in group to user : " & GetExceptionText(ex))
+        End Try
+    End Sub
+    Private Sub btnGroupsUsersRemove_Click(sender As Object, e As EventArgs)
+        RemoveSelectedFromListBox(lstGroupsUsersSelected)
+    End Sub
+
+    ''' <summary>
+    ''' Works the same way as the group add, for timezones and m_lstTimezoneUsers.
+    ''' </summary>
+    Private Sub btnUserTimezonesAdd_Click(sender As Object, e As EventArgs)
+        Try
+            If lstTimezones.SelectedIndex >= 0 Then
+
+                For Each item As Ralvaria.Forms.ItemWithID In lstTimezones.SelectedItems
+
+                    If CType(m_lstTimezoneUsers.Find(Function(tu) tu.timezone_id = item.ID), TimezoneData) Is Nothing Then
+
+                        Dim oTimezoneUser As New TimezonesUserData
+                        oTimezoneUser.user_id = m_ID
+                        Dim sName = item.Name
+                        Dim bi As Integer = item.ID
+
+                        oTimezoneUser.timezone_id = bi
+
+                        lstUserTimezonesSelected.Items.Add(New ItemWithIDAndBaseData(sName, CStr(-1), oTimezoneUser))
+
+                        m_lstTimezoneUsers.Add(oTimezoneUser)
+                    End If
+                Next
+
+                RecordIsDirtySub()
+            End If
+        Catch ex As Exception
+            DatabaseLogger.AddToDatabaseLog("Error in timezone to user : " & GetExceptionText(ex))
+        End Try
+    End Sub
+    Private Sub btnUserTimezonesRemove_Click(sender As Object, e As EventArgs)
+        RemoveSelectedFromListBox(lstUserTimezonesSelected)
+    End Sub
+
+    ''' <summary>
+    ''' Works the same way as the group add, for vehicle types and m_lstVehicleTypesUsers.
+    ''' </summary>
+    Private Sub btnUserVehicleTypesAdd_Click(sender As Object, e As EventArgs)
+        Try
+            If lstVehicleTypes.SelectedIndex >= 0 Then
+
+                For Each item As Ralvaria.Forms.ItemWithID In lstVehicleTypes.SelectedItems
+
+                    If CType(m_lstVehicleTypesUsers.Find(Function(tu) tu.vehicle_type_id = item.ID), VehicleTypeData) Is Nothing Then
+
+                        Dim oVehicleTypeUser As New UserVehicleTypeData
+                        oVehicleTypeUser.user_id = m_ID
+                        Dim sName = item.Name
+                        Dim bi As Integer = item.ID
+
+                        oVehicleTypeUser.vehicle_type_id = bi
+
+                        lstUserVehicleTypesSelected.Items.Add(New ItemWithIDAndBaseData(sName, CStr(-1), oVehicleTypeUser))
+
+                        m_lstVehicleTypesUsers.Add(oVehicleTypeUser)
+                    End If
+                Next
+
+                RecordIsDirtySub()
+            End If
+        Catch ex As Exception
+            DatabaseLogger.AddToDatabaseLog("Error in vehicle type to user : " & GetExceptionText(ex))
+        End Try
+    End Sub
+    Private Sub btnUserVehicleTypesRemove_Click(sender As Object, e As EventArgs)
+        RemoveSelectedFromListBox(lstUserVehicleTypesSelected)
+    End Sub
+
+
+    ''' <summary>
+    ''' The one timezone picked in lstUsersZonesTimezones is applied to every zone added in this
+    ''' click.
+    ''' </summary>
+    Private Sub btnUsersZonesAdd_Click(sender As Object, e As EventArgs)
+        Try
+            If lstZones.SelectedIndex >= 0 Then
+
+                For Each item As Ralvaria.Forms.ItemWithID In lstZones.SelectedItems
+
+                    Dim itemTimeZone As Ralvaria.Forms.ItemWithID = Nothing
+
+                    ' With no timezone selected, itemTimeZone stays Nothing and each zone is added
+                    ' without a timezone.
+                    If lstUsersZonesTimezones.SelectedIndex > -1 Then
+
+                        itemTimeZone = lstUsersZonesTimezones.SelectedItem
+
+                    End If
+
+                    ' Duplicates are found by zone id alone. A zone already assigned is skipped
+                    ' even when a different timezone is picked.
+                    If CType(m_lstZonesUsers.Find(Function(z) z.zone_id = item.ID), UserZoneData) Is Nothing Then
+
+                        Dim oZoneUser As New UserZoneData
+                        oZoneUser.user_id = m_ID
+                        Dim sName As String = item.Name
+
+                        Dim bi As Integer = item.ID
+                        oZoneUser.zone_id = bi
+
+                        ' A timezone ID of -1 counts as no timezone. Otherwise its name is added
+                        ' to the text, e.g. "Lobby (Night)".
+                        If itemTimeZone IsNot Nothing AndAlso itemTimeZone.ID > -1 Then
+
+                            oZoneUser.timezone_id = itemTimeZone.ID
+                            sName += " (" & itemTimeZone.Name & ")"
+
+                        End If
+
+                        lstUsersZonesSelected.Items.Add(New ItemWithIDAndBaseData(sName, CStr(-1), oZoneUser))
+
+                        m_lstZonesUsers.Add(oZoneUser)
+
+                    End If
+                Next
+
+                RecordIsDirtySub()
+            End If
+        Catch ex As Exception
+            DatabaseLogger.AddToDatabaseLog("Error in zone/timezone to user : " & GetExceptionText(ex))
+        End Try
+    End Sub
+    Private Sub btnUsersZonesRemove_Click(sender As Object, e As EventArgs)
+        RemoveSelectedFromListBox(lstUsersZonesSelected)
+    End Sub
+
+    Private Sub ClearPrintSettingsToolStripMenuItem_Click(sender As Object, e As EventArgs)
+
+        PrinterSettingsChangedHandler("")
+
+        ' bp may be Nothing. Then only the handler call above takes effect.
+        If bp IsNot Nothing Then
+
+            bp.SerializedPrinterSettings = ""
+        End If
+    End Sub
+
+#Region "Async Database UI Population"
+
+    ''' <summary>
+    ''' Fills every lookup list on the edit form. The token source is kept in _tabCancellationToken,
+    ''' which ValidateBadgeAsync also uses. Any exception becomes a failed ErrorResult carrying its
+    ''' message.
+    ''' </summary>
+    Private Async Function LoadListsAsync(tokenSource As CancellationTokenSource) As Task(Of ErrorResult)
+        _tabCancellationToken = tokenSource
+        Dim bSuccess As Boolean = True
+        Dim sMessage As String = ""
+
+        Try
+            ' These are cleared first, so a reload does not duplicate entries.
+            lstGroupsUsers.Items.Clear()
+            lstTimezones.Items.Clear()
+            lstZones.Items.Clear()
+            lstVehicleTypes.Items.Clear()
+            lstUsersZonesTimezones.Items.Clear()
+            cboCurrentZone.Items.Clear()
+            cboUserProfiles.Items.Clear()
+            cboCompanies.Items.Clear()
+            cboUserWatchList.Items.Clear()
+            cboGender.Items.Clear()
+
+            ' All queries are started before any await, so they run at the same time.
+            Dim tskUDFs As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.UDFs, "", tokenSource.Token)
+            Dim tskGroups As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.Groups, "", tokenSource.Token)
+            Dim tskTimezones As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.Timezones, "", tokenSource.Token)
+            Dim tskVehicleTypes As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.VehicleTypes, "", tokenSource.Token)
+            Dim tskZones As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.Zones, "", tokenSource.Token)
+            Dim tskUserProfiles As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.UserProfiles, "", tokenSource.Token)
+            Dim tskBadgeTypes As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.BadgeTypes, "", tokenSource.Token)
+            ' Holds only groups that are not deleted and are flagged as default.
+            Dim tskGrpDefault As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.Groups, " WHERE deleted_at IS NULL AND is_default = 1", "", tokenSource.Token)
+            Dim tskClientSettings As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.ClientSettings, "", tokenSource.Token)
+            Dim tskCompanies As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.Companies, "", tokenSource.Token)
+            Dim tskWatchLists As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.WatchLists, "", tokenSource.Token)
+
+            ' Awaiting WhenAll first means .Result below does not block. If any query fails, its
+            ' exception surfaces here and none of the fields below are assigned.
+            Await Task.WhenAll(New Task(Of List(Of BaseData))() {tskUDFs, tskGroups, tskTimezones, tskVehicleTypes, tskZones, tskUserProfiles, tskBadgeTypes, tskGrpDefault, tskClientSettings, tskCompanies, tskWatchLists})
+
+            m_UDFs = tskUDFs.Result
+            m_lstGroups = tskGroups.Result
+            m_lstTimezones = tskTimezones.Result
+            m_lstVehicleTypes = tskVehicleTypes.Result
+            m_lstZones = tskZones.Result
+            m_lstUserProfiles = tskUserProfiles.Result
+            m_lstBadgeTypes = tskBadgeTypes.Result
+            m_lstGrpDefault = tskGrpDefault.Result
+            m_lstClientSettings = tskClientSettings.Result
+            Dim lstCompanies As List(Of BaseData) = tskCompanies.Result
+            Dim lstWatchLists As List(Of BaseData) = tskWatchLists.Result
+
+            ' The blank first entry with ID -1 lets gender stay unset. Each entry shows the enum
+            ' name and stores its numeric value as the ID.
+            cboGender.Items.Add(New Ralvaria.Forms.ItemWithID("", CStr(-1)))
+            For Each iGender As Integer In [Enum].GetValues(GetType(GENDER))
+                cboGender.Items.Add(New Ralvaria.Forms.ItemWithID([Enum].GetName(GetType(GENDER), iGender), CStr(iGender)))
+            Next
+
+            If m_lstGroups IsNot Nothing AndAlso m_lstGroups.Count > 0 Then
+                For Each oGroup As GroupData In m_lstGroups
+                    lstGroupsUsers.Items.Add(New Ralvaria.Forms.ItemWithID(oGroup.name, CStr(oGroup.id)))
+                Next
+            End If
+
+            If m_lstTimezones IsNot Nothing AndAlso m_lstTimezones.Count > 0 Then
+                For Each oTimezone As TimezoneData In m_lstTimezones
+                    lstTimezones.Items.Add(New Ralvaria.Forms.ItemWithID(oTimezone.name, CStr(oTimezone.id)))
+                    lstUsersZonesTimezones.Items.Add(New Ralvaria.Forms.ItemWithID(oTimezone.name, CStr(oTimezone.id)))
+                Next
+            End If
+
+            If m_lstZones IsNot Nothing AndAlso m_lstZones.Count > 0 Then
+                ' Redraw is suspended while both zone controls are filled from the same list.
+                lstZones.BeginUpdate()
+                cboCurrentZone.BeginUpdate()
+                For Each oZone As ZoneData In m_lstZones
+                    lstZones.Items.Add(New Ralvaria.Forms.ItemWithID(oZone.name, CStr(oZone.id)))
+                    cboCurrentZone.Items.Add(New Ralvaria.Forms.ItemWithID(oZone.name, CStr(oZone.id)))
+                Next
+                lstZones.EndUpdate()
+                cboCurrentZone.EndUpdate()
+            End If
+
+            If m_lstUserProfiles IsNot Nothing AndAlso m_lstUserProfiles.Count > 0 Then
+                For Each oProfile As UserProfileData In m_lstUserProfiles
+                    cboUserProfiles.Items.Add(New Ralvaria.Forms.ItemWithIDAndObject(oProfile.name, oProfile.id, oProfile))
+                    ' If several profiles are flagged default, the last one in the list wins.
+                    If oProfile.is_default Then
+                        iDefaultUserProfileId = oProfile.id
+                    End If
+                Next
+                ' The blank entry is added last, and only when at least one profile exists.
+                cboUserProfiles.Items.Add(New Ralvaria.Forms.ItemWithIDAndObject("", -1, Nothing))
+            End If
+
+            If m_lstVehicleTypes IsNot Nothing AndAlso m_lstVehicleTypes.Count > 0 Then
+                For Each oVehicleType As VehicleTypeData In m_lstVehicleTypes
+                    lstVehicleTypes.Items.Add(New Ralvaria.Forms.ItemWithID(oVehicleType.name, CStr(oVehicleType.id)))
+                Next
+            End If
+
+            If lstCompanies IsNot Nothing AndAlso lstCompanies.Count > 0 Then
+                For Each oCompany As CompanyData In lstCompanies
+                    cboCompanies.Items.Add(New Ralvaria.Forms.ItemWithID(oCompany.name, CStr(oCompany.id)))
+                Next
+            End If
+
+            ' This blank entry is added even when there are no watch lists.
+            cboUserWatchList.Items.Add(New Ralvaria.Forms.ItemWithID("", CStr(-1)))
+            If lstWatchLists IsNot Nothing AndAlso lstWatchLists.Count > 0 Then
+                For Each oWatchList As WatchListData In lstWatchLists
+                    cboUserWatchList.Items.Add(New Ralvaria.Forms.ItemWithID(oWatchList.name, CStr(oWatchList.id)))
+                Next
+            End If
+
+            tabUserEdit.Text = m_Settings.NCUser
+
+            If m_Settings.BEnableGenderField Then
+                lblGender.Visible = True
+                cboGender.Visible = True
+            Else
+                lblGender.Visible = False
+                cboGender.Visible = False
+            End If
+        Catch ex As Exception
+            bSuccess = False
+            sMessage = ex.Message
+        End Try
+
+        ' This runs after the Try, so the names are registered for validation even when loading
+        ' fails.
+        m_lstControlsToValidate.Add(New KeyValuePair(Of Control, Control)(txtFirstName, lblFirstName))
+        m_lstControlsToValidate.Add(New KeyValuePair(Of Control, Control)(txtLastName, lblLastName))
+
+        Return New ErrorResult(bSuccess, sMessage)
+    End Function
+
+#Region "Badges Database Update"
+
+    ''' <summary>
+    ''' Rejects a badge number and facility code pair already held by another non-deleted badge of a
+    ''' non-deleted user. A new badge is also rejected if it is already in this form's badge list.
+    ''' </summary>
+    Private Async Function ValidateBadgeAsync(oBadge As BadgeData) As Task(Of ErrorResult)
+        Dim sMessage As String = ""
+        Dim bError As Boolean = False
+        Dim sFacilityCode As String = ""
+
+        ' A missing facility code is compared as "-1", the same as ISNULL(facility_code,'-1') in
+        ' the query. So a null code and an empty code match each other.
+        If String.IsNullOrEmpty(oBadge.facility_code) Then
+            sFacilityCode = "-1"
+        Else
+            sFacilityCode = oBadge.facility_code
+        End If
+
+        ' Single quotes are doubled because the values sit inside quoted SQL literals, e.g. O'Neil
+        ' becomes O''Neil. A null badge_no is compared as an empty string.
+        Dim sBadgeNo As String = If(oBadge.badge_no, "").Replace("'", "''")
+        sFacilityCode = sFacilityCode.Replace("'", "''")
+
+        ' The id condition leaves out the badge being edited.
+        Dim sWhere As String = " deleted_at is null and badge_no = '" & sBadgeNo & "' and ISNULL(facility_code,'-1') = '" & sFacilityCode & "' and id <> " & CStr(oBadge.id) & " and exists (select id from users where id = badges.user_id and deleted_at IS NULL)"
+
+        Dim lstBadges As List(Of BaseData) = Await GetListAsync(ApplicationDataTypes.Badges, sWhere, " badge_no ASC", _tabCancellationToken)
+
+        ' On a match the error is logged and shown, and the method returns at once, skipping the
+        ' in-form check. sMessage stays empty.
+        If lstBadges IsNot Nothing AndAlso lstBadges.Count > 0 Then
+            Dim sError As String = "Badge number " & oBadge.badge_no & " already in use!"
+            DatabaseLogger.AddToDatabaseLog(sError)
+            m_cXPEAPIService.ShowErrorMessage(sError)
+            bError = True
+            Return New ErrorResult(bError, sMessage)
+        End If
+
+        ' This check applies only to a new badge (id -1). It compares the raw badge_no and
+        ' facility_code with the badges already held in m_lstBadges.
+        If CType(m_lstBadges.Find(Function(b As BadgeData) b.badge_no = oBadge.badge_no AndAlso b.facility_code = oBadge.facility_code), BadgeData) IsNot Nothing AndAlso oBadge.id = -1 Then
+            DatabaseLogger.AddToDatabaseLog("Badge already added for the user!")
+            m_cXPEAPIService.ShowErrorMessage("Badge already added for the user!")
+            bError = True
+        End If
+
+        Return New ErrorResult(bError, sMessage)
+    End Function
+
+#End Region
+#End Region
+
 End Class
