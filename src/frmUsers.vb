@@ -36,22 +36,42 @@ Partial Public Class frmUsers
     Dim lstUserFingerprints As New List(Of FingerprintData) 'maintains list of fingerprints on user form
     Dim m_iSelectedFingerprint As Integer = -1 'contains id of the database of the selected fingerprint
     Dim m_selectedUserProfileData As UserProfileData = Nothing
-    Private m_hostData As HostData = Nothing
+    Private m_hostData As UserData = Nothing
     Private iDefaultUserProfileId As Integer = -1 'store the id of the default credentialprofile
-    Dim frmShowBadgesUsers As frmShowListOfBadges = Nothing
+    Dim frmShowBadgesUsers As frmShowBadges = Nothing
 
     ''' <summary>
     ''' Starting values only; the constructor overwrites all four with picEmp's actual bounds.
     ''' </summary>
     Dim m_picLeft As Integer = 0
     Dim m_picTop As Integer = 2
+    Dim m_picWidth As Integer = 0
     Dim m_picHeight As Integer = 215
     Dim m_bImageChanged As Boolean = False
     Dim m_bAllowUpdateBadge As Boolean = False
-    Dim m_UDFs As Ralvaria.Models.UserDefinedData() = Nothing
+    Dim m_UDFs As List(Of BaseData) = Nothing
     Dim bp As cBadgePrinting = Nothing
 
-    Private _tabOpContext As TabPage = Nothing
+    Private _tabOpContext As OperationContextCollection = Nothing
+
+    Public Delegate Sub ViewUserHistoryEventHandler(ByVal iUserID As Integer)
+
+    Dim m_SelectedUserData As UserData = Nothing
+    Dim m_userLastZone As UserLastZoneData = Nothing
+    Dim m_login As LoginData = Nothing
+    Dim m_picture As PictureData = Nothing
+    Dim m_picEmpRect As Rectangle = Nothing
+    ''' <summary>
+    ''' Part of the type name of the main window; hosted there, badges may always be updated.
+    ''' </summary>
+    Const mainref As String = "frmMain"
+    Dim m_lstGroups As List(Of BaseData) = Nothing
+    Dim m_lstTimezones As List(Of BaseData) = Nothing
+    Dim m_lstVehicleTypes As List(Of BaseData) = Nothing
+    Dim m_lstZones As List(Of BaseData) = Nothing
+    Dim m_lstUserProfiles As List(Of BaseData) = Nothing
+    Dim m_lstGrpDefault As List(Of BaseData) = Nothing
+    Dim m_lstClientSettings As List(Of BaseData) = Nothing
 
     ''' <summary>
     ''' Raised by bp whenever the printer settings change. Saving at once keeps the new setting for
@@ -239,7 +259,6 @@ Partial Public Class frmUsers
             CaptureImageDestroy()
         End If
 
-        setImageIntoPicRect(My.Resources.blank_face, picEmp, m_picEmpRect)
         MonthCalendarSelector.Hide()
         dgvBadges.Rows.Clear()
         UpdateUserBadgeCountLabel()
@@ -307,6 +326,8 @@ Partial Public Class frmUsers
             picEmp.Image = Nothing
         End If
 
+        setImageIntoPicRect(My.Resources.blank_face, picEmp, m_picEmpRect)
+        fillUsersUDFs(Nothing)
         btnViewLogin.Visible = False
         m_bRecordLoading = False
     End Sub
@@ -660,7 +681,7 @@ Partial Public Class frmUsers
         Return (bRes)
     End Function
 
-    Private Sub dtp_ValueChanged(sender As Object, e As EventArgs)
+    Private Sub dtp_ValueChanged(sender As Object, e As EventArgs) Handles dtpUserStartDate.ValueChanged, dtpUserEndDate.ValueChanged
         ' Skipped while a record is loading or clearing, because those paths set CustomFormat
         ' themselves.
         If Not m_bRecordLoading Then
@@ -712,7 +733,7 @@ Partial Public Class frmUsers
     ''' Adds each selected group the user does not already have. The same GroupUserData object goes
     ''' into both the selected list box and m_lstGroupUsers, so the two stay paired.
     ''' </summary>
-    Private Sub btnGroupsUsersAdd_Click(sender As Object, e As EventArgs)
+    Private Sub btnGroupsUsersAdd_Click(sender As Object, e As EventArgs) Handles btnGroupsUsersAdd.Click
         Try
             ' SelectedIndex is -1 when nothing is selected. Then nothing is added and the record
             ' is not marked dirty.
@@ -720,7 +741,7 @@ Partial Public Class frmUsers
 
                 For Each item As Ralvaria.Forms.ItemWithID In lstGroupsUsers.SelectedItems
 
-                    If CType(m_lstGroupUsers.Find(Function(gu) gu.group_id = item.ID), GroupData) Is Nothing Then
+                    If CType(m_lstGroupUsers.Find(Function(gu) gu.group_id = item.ID), GroupUserData) Is Nothing Then
 
                         Dim oGroupUser As New GroupUserData()
                         oGroupUser.user_id = m_ID
@@ -746,20 +767,20 @@ Partial Public Class frmUsers
             DatabaseLogger.AddToDatabaseLog("Error in group to user : " & GetExceptionText(ex))
         End Try
     End Sub
-    Private Sub btnGroupsUsersRemove_Click(sender As Object, e As EventArgs)
+    Private Sub btnGroupsUsersRemove_Click(sender As Object, e As EventArgs) Handles btnGroupsUsersRemove.Click
         RemoveSelectedFromListBox(lstGroupsUsersSelected)
     End Sub
 
     ''' <summary>
     ''' Works the same way as the group add, for timezones and m_lstTimezoneUsers.
     ''' </summary>
-    Private Sub btnUserTimezonesAdd_Click(sender As Object, e As EventArgs)
+    Private Sub btnUserTimezonesAdd_Click(sender As Object, e As EventArgs) Handles btnUserTimezonesAdd.Click
         Try
             If lstTimezones.SelectedIndex >= 0 Then
 
                 For Each item As Ralvaria.Forms.ItemWithID In lstTimezones.SelectedItems
 
-                    If CType(m_lstTimezoneUsers.Find(Function(tu) tu.timezone_id = item.ID), TimezoneData) Is Nothing Then
+                    If CType(m_lstTimezoneUsers.Find(Function(tu) tu.timezone_id = item.ID), TimezonesUserData) Is Nothing Then
 
                         Dim oTimezoneUser As New TimezonesUserData
                         oTimezoneUser.user_id = m_ID
@@ -780,20 +801,20 @@ Partial Public Class frmUsers
             DatabaseLogger.AddToDatabaseLog("Error in timezone to user : " & GetExceptionText(ex))
         End Try
     End Sub
-    Private Sub btnUserTimezonesRemove_Click(sender As Object, e As EventArgs)
+    Private Sub btnUserTimezonesRemove_Click(sender As Object, e As EventArgs) Handles btnUserTimezonesRemove.Click
         RemoveSelectedFromListBox(lstUserTimezonesSelected)
     End Sub
 
     ''' <summary>
     ''' Works the same way as the group add, for vehicle types and m_lstVehicleTypesUsers.
     ''' </summary>
-    Private Sub btnUserVehicleTypesAdd_Click(sender As Object, e As EventArgs)
+    Private Sub btnUserVehicleTypesAdd_Click(sender As Object, e As EventArgs) Handles btnUserVehicleTypesAdd.Click
         Try
             If lstVehicleTypes.SelectedIndex >= 0 Then
 
                 For Each item As Ralvaria.Forms.ItemWithID In lstVehicleTypes.SelectedItems
 
-                    If CType(m_lstVehicleTypesUsers.Find(Function(tu) tu.vehicle_type_id = item.ID), VehicleTypeData) Is Nothing Then
+                    If CType(m_lstVehicleTypesUsers.Find(Function(tu) tu.vehicle_type_id = item.ID), UserVehicleTypeData) Is Nothing Then
 
                         Dim oVehicleTypeUser As New UserVehicleTypeData
                         oVehicleTypeUser.user_id = m_ID
@@ -814,7 +835,7 @@ Partial Public Class frmUsers
             DatabaseLogger.AddToDatabaseLog("Error in vehicle type to user : " & GetExceptionText(ex))
         End Try
     End Sub
-    Private Sub btnUserVehicleTypesRemove_Click(sender As Object, e As EventArgs)
+    Private Sub btnUserVehicleTypesRemove_Click(sender As Object, e As EventArgs) Handles btnUserVehicleTypesRemove.Click
         RemoveSelectedFromListBox(lstUserVehicleTypesSelected)
     End Sub
 
@@ -823,7 +844,7 @@ Partial Public Class frmUsers
     ''' The one timezone picked in lstUsersZonesTimezones is applied to every zone added in this
     ''' click.
     ''' </summary>
-    Private Sub btnUsersZonesAdd_Click(sender As Object, e As EventArgs)
+    Private Sub btnUsersZonesAdd_Click(sender As Object, e As EventArgs) Handles btnUsersZonesAdd.Click
         Try
             If lstZones.SelectedIndex >= 0 Then
 
@@ -872,11 +893,11 @@ Partial Public Class frmUsers
             DatabaseLogger.AddToDatabaseLog("Error in zone/timezone to user : " & GetExceptionText(ex))
         End Try
     End Sub
-    Private Sub btnUsersZonesRemove_Click(sender As Object, e As EventArgs)
+    Private Sub btnUsersZonesRemove_Click(sender As Object, e As EventArgs) Handles btnUsersZonesRemove.Click
         RemoveSelectedFromListBox(lstUsersZonesSelected)
     End Sub
 
-    Private Sub ClearPrintSettingsToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub ClearPrintSettingsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ClearPrintSettingsToolStripMenuItem.Click
 
         PrinterSettingsChangedHandler("")
 
@@ -890,12 +911,12 @@ Partial Public Class frmUsers
 #Region "Async Database UI Population"
 
     ''' <summary>
-    ''' Fills every lookup list on the edit form. The token source is kept in _tabCancellationToken,
+    ''' Fills every lookup list on the edit form. The operation context is kept in _tabOpContext,
     ''' which ValidateBadgeAsync also uses. Any exception becomes a failed ErrorResult carrying its
     ''' message.
     ''' </summary>
-    Private Async Function LoadListsAsync(tokenSource As CancellationTokenSource) As Task(Of ErrorResult)
-        _tabCancellationToken = tokenSource
+    Private Async Function LoadListsAsync(opContext As OperationContextCollection) As Task(Of ErrorResult)
+        _tabOpContext = opContext
         Dim bSuccess As Boolean = True
         Dim sMessage As String = ""
 
@@ -913,18 +934,18 @@ Partial Public Class frmUsers
             cboGender.Items.Clear()
 
             ' All queries are started before any await, so they run at the same time.
-            Dim tskUDFs As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.UDFs, "", tokenSource.Token)
-            Dim tskGroups As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.Groups, "", tokenSource.Token)
-            Dim tskTimezones As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.Timezones, "", tokenSource.Token)
-            Dim tskVehicleTypes As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.VehicleTypes, "", tokenSource.Token)
-            Dim tskZones As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.Zones, "", tokenSource.Token)
-            Dim tskUserProfiles As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.UserProfiles, "", tokenSource.Token)
-            Dim tskBadgeTypes As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.BadgeTypes, "", tokenSource.Token)
+            Dim tskUDFs As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.UDFs, "", opContext.CreateOperationId)
+            Dim tskGroups As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.Groups, "", opContext.CreateOperationId)
+            Dim tskTimezones As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.Timezones, "", opContext.CreateOperationId)
+            Dim tskVehicleTypes As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.VehicleTypes, "", opContext.CreateOperationId)
+            Dim tskZones As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.Zones, "", opContext.CreateOperationId)
+            Dim tskUserProfiles As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.UserProfiles, "", opContext.CreateOperationId)
+            Dim tskBadgeTypes As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.BadgeTypes, "", opContext.CreateOperationId)
             ' Holds only groups that are not deleted and are flagged as default.
-            Dim tskGrpDefault As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.Groups, " WHERE deleted_at IS NULL AND is_default = 1", "", tokenSource.Token)
-            Dim tskClientSettings As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.ClientSettings, "", tokenSource.Token)
-            Dim tskCompanies As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.Companies, "", tokenSource.Token)
-            Dim tskWatchLists As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.WatchLists, "", tokenSource.Token)
+            Dim tskGrpDefault As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.Groups, " WHERE deleted_at IS NULL AND is_default = 1", "", opContext.CreateOperationId)
+            Dim tskClientSettings As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.ClientSettings, "", opContext.CreateOperationId)
+            Dim tskCompanies As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.Companies, "", opContext.CreateOperationId)
+            Dim tskWatchLists As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.WatchLists, "", opContext.CreateOperationId)
 
             ' Awaiting WhenAll first means .Result below does not block. If any query fails, its
             ' exception surfaces here and none of the fields below are assigned.
@@ -1055,16 +1076,16 @@ Partial Public Class frmUsers
         ' The id condition leaves out the badge being edited.
         Dim sWhere As String = " deleted_at is null and badge_no = '" & sBadgeNo & "' and ISNULL(facility_code,'-1') = '" & sFacilityCode & "' and id <> " & CStr(oBadge.id) & " and exists (select id from users where id = badges.user_id and deleted_at IS NULL)"
 
-        Dim lstBadges As List(Of BaseData) = Await GetListAsync(ApplicationDataTypes.Badges, sWhere, " badge_no ASC", _tabCancellationToken)
+        Dim lstBadges As List(Of BaseData) = Await GetListAsync(ApplicationDataTypes.Badges, sWhere, " badge_no ASC", _tabOpContext.CreateOperationId)
 
         ' On a match the error is logged and shown, and the method returns at once, skipping the
-        ' in-form check. sMessage stays empty.
+        ' in-form check.
         If lstBadges IsNot Nothing AndAlso lstBadges.Count > 0 Then
             Dim sError As String = "Badge number " & oBadge.badge_no & " already in use!"
             DatabaseLogger.AddToDatabaseLog(sError)
             m_cXPEAPIService.ShowErrorMessage(sError)
             bError = True
-            Return New ErrorResult(bError, sMessage)
+            Return New ErrorResult(Not bError, sError)
         End If
 
         ' This check applies only to a new badge (id -1). It compares the raw badge_no and
@@ -1072,13 +1093,169 @@ Partial Public Class frmUsers
         If CType(m_lstBadges.Find(Function(b As BadgeData) b.badge_no = oBadge.badge_no AndAlso b.facility_code = oBadge.facility_code), BadgeData) IsNot Nothing AndAlso oBadge.id = -1 Then
             DatabaseLogger.AddToDatabaseLog("Badge already added for the user!")
             m_cXPEAPIService.ShowErrorMessage("Badge already added for the user!")
+            sMessage = "Badge already added for the user!"
             bError = True
         End If
 
-        Return New ErrorResult(bError, sMessage)
+        Return New ErrorResult(Not bError, sMessage)
     End Function
 
 #End Region
 #End Region
+
+    Public Overrides Function LoadFormData(opContext As OperationContextCollection) As Task(Of ErrorResult)
+        Return LoadListsAsync(opContext)
+    End Function
+
+    Public Overrides Function GetApplicationDataType() As modXPEModelDataTypes.ApplicationDataTypes
+        Return modXPEModelDataTypes.ApplicationDataTypes.Users
+    End Function
+
+    Public Overrides Function GetDataTypeName() As String
+        Return "Users"
+    End Function
+
+    ''' <summary>
+    ''' Builds the user from every field LoadRecord shows. The loaded user is updated in place, so
+    ''' what the form does not show (host, external id) stays; a new user starts empty.
+    ''' </summary>
+    Public Overrides Function GetData() As BaseData
+        Dim oUser As UserData = If(m_SelectedUserData, New UserData())
+
+        oUser.id = m_ID
+        oUser.first_name = txtFirstName.Text
+        oUser.last_name = txtLastName.Text
+        oUser.mi = txtMI.Text
+        oUser.gender = If(cboGender.SelectedIndex > 0, CStr(ItemWithID.GetComboIDValue(cboGender, Nothing)), "")
+        oUser.company_id = NullToInteger(ItemWithID.GetComboIDValue(cboCompanies, Nothing), -1)
+        oUser.current_zone_id = NullToInteger(ItemWithID.GetComboIDValue(cboCurrentZone, Nothing), -1)
+        oUser.user_profile_id = NullToInteger(ItemWithID.GetComboIDValue(cboUserProfiles, Nothing), -1)
+        oUser.watch_list_id = NullToInteger(ItemWithID.GetComboIDValue(cboUserWatchList, Nothing), -1)
+        oUser.is_visitor = chkUserIsVisitor.Checked
+        oUser.is_host = chkUserIsHost.Checked
+        oUser.email = txtEmpEmail.Text
+        oUser.telephone = txtEmpPhone.Text
+        oUser.employee_no = txtEmployeeID.Text
+        oUser.address_line_1 = txtEmpAddress1.Text
+        oUser.address_line_2 = txtEmpAddress2.Text
+        oUser.telephone_cell = txtEmpCellPhone.Text
+        oUser.address_city = txtEmpCity.Text
+        oUser.address_zip = txtEmpZipcode.Text
+        oUser.state = txtEmpState.Text
+        oUser.job_title = txtEmpJobTitle.Text
+        oUser.start_date = GetDTPDate(dtpUserStartDate)
+        oUser.end_date = GetDTPDate(dtpUserEndDate)
+
+        GetUDFValuesFromGrid()
+        Return oUser
+    End Function
+
+    ''' <summary>
+    ''' An unchecked picker is no date. Value shows the date in local time (its Tag keeps it as
+    ''' stored), so it goes back converted to UTC.
+    ''' </summary>
+    Private Function GetDTPDate(dtp As DateTimePicker) As Date?
+        If Not dtp.Checked Then
+            Return Nothing
+        End If
+
+        Return dtp.Value.ToUniversalTime()
+    End Function
+
+    ''' <summary>
+    ''' The photo's frame is known only once the designer has placed picEmp; a form opened for a new
+    ''' user shows the blank face in it.
+    ''' </summary>
+    Private Sub frmUsers_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        m_picEmpRect = New Rectangle(m_picLeft, m_picTop, m_picWidth, m_picHeight)
+
+        If picEmp.Image Is Nothing Then
+            setImageIntoPicRect(My.Resources.blank_face, picEmp, m_picEmpRect)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Takes the selected rows out of lst and their entries out of the user's lists. An entry that
+    ''' is already stored goes to DependenciesRemoved, so the save deletes it.
+    ''' </summary>
+    Private Sub RemoveSelectedFromListBox(lst As ListBox)
+        If lst.SelectedIndex < 0 Then
+            Return
+        End If
+
+        While lst.SelectedItems.Count > 0
+            Dim item As ItemWithIDAndBaseData = CType(lst.SelectedItems(0), ItemWithIDAndBaseData)
+            Dim oEntry As BaseData = item.oBaseData
+
+            m_lstGroupUsers.Remove(oEntry)
+            m_lstZonesUsers.Remove(oEntry)
+            m_lstTimezoneUsers.Remove(oEntry)
+            m_lstVehicleTypesUsers.Remove(oEntry)
+            m_lstUserDependencies.RemoveAll(Function(d) d Is oEntry)
+
+            If oEntry.id > 0 Then
+                DependenciesRemoved.Add(oEntry)
+            End If
+
+            lst.Items.Remove(item)
+        End While
+
+        RecordIsDirtySub()
+    End Sub
+
+    ''' <summary>
+    ''' Name of the record with id iID in lst, or the id itself when the list lacks it.
+    ''' </summary>
+    Private Function GetNameFromList(lst As List(Of BaseData), iID As Integer) As String
+        Dim o As Object = Nothing
+
+        If lst IsNot Nothing Then
+            o = lst.Find(Function(x) x.id = iID)
+        End If
+
+        Return If(o Is Nothing, CStr(iID), CStr(o.name))
+    End Function
+
+    ''' <summary>
+    ''' Shows the user's zones as "Zone (Timezone)", or the zone alone when it has no timezone. Each
+    ''' row carries its UserZoneData, as the add handler's rows do.
+    ''' </summary>
+    Private Sub fillZoneUsersSelected()
+        lstUsersZonesSelected.Items.Clear()
+
+        For Each oZoneUser As UserZoneData In m_lstZonesUsers
+            Dim sName As String = GetNameFromList(m_lstZones, oZoneUser.zone_id)
+
+            If oZoneUser.timezone_id > 0 Then
+                sName += " (" & GetNameFromList(m_lstTimezones, oZoneUser.timezone_id) & ")"
+            End If
+
+            lstUsersZonesSelected.Items.Add(New ItemWithIDAndBaseData(sName, CStr(oZoneUser.id), oZoneUser))
+        Next
+    End Sub
+
+    Private Sub fillTimezoneUsersSelected(bd As BaseData)
+        lstUserTimezonesSelected.Items.Clear()
+
+        For Each oTimezoneUser As TimezonesUserData In m_lstTimezoneUsers
+            lstUserTimezonesSelected.Items.Add(New ItemWithIDAndBaseData(GetNameFromList(m_lstTimezones, oTimezoneUser.timezone_id), CStr(oTimezoneUser.id), oTimezoneUser))
+        Next
+    End Sub
+
+    Private Sub fillGroupUsersSelected(bd As BaseData)
+        lstGroupsUsersSelected.Items.Clear()
+
+        For Each oGroupUser As GroupUserData In m_lstGroupUsers
+            lstGroupsUsersSelected.Items.Add(New ItemWithIDAndBaseData(GetNameFromList(m_lstGroups, oGroupUser.group_id), CStr(oGroupUser.id), oGroupUser))
+        Next
+    End Sub
+
+    Private Sub fillVehicleTypesSelected(bd As BaseData)
+        lstUserVehicleTypesSelected.Items.Clear()
+
+        For Each oVehicleTypeUser As UserVehicleTypeData In m_lstVehicleTypesUsers
+            lstUserVehicleTypesSelected.Items.Add(New ItemWithIDAndBaseData(GetNameFromList(m_lstVehicleTypes, oVehicleTypeUser.vehicle_type_id), CStr(oVehicleTypeUser.id), oVehicleTypeUser))
+        Next
+    End Sub
 
 End Class
