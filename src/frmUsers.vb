@@ -66,9 +66,7 @@ Partial Public Class frmUsers
     ''' </summary>
     Const mainref As String = "frmMain"
     Dim m_lstGroups As List(Of BaseData) = Nothing
-    Dim m_lstTimezones As List(Of BaseData) = Nothing
     Dim m_lstVehicleTypes As List(Of BaseData) = Nothing
-    Dim m_lstZones As List(Of BaseData) = Nothing
     Dim m_lstUserProfiles As List(Of BaseData) = Nothing
     Dim m_lstGrpDefault As List(Of BaseData) = Nothing
     Dim m_lstClientSettings As List(Of BaseData) = Nothing
@@ -628,13 +626,13 @@ Partial Public Class frmUsers
             End If
 
             ' A record with deleted_at set keeps its profile locked.
-            cboUserProfiles.Enabled = String.IsNullOrEmpty(m_SelectedUserData.deleted_at)
+            cboUserProfiles.Enabled = m_SelectedUserData.deleted_at Is Nothing
 
             If LoggedInUser.CanEdit = False Then
                 m_parentForm.DisableTabControls(m_parentForm.tcCrud.SelectedTab)
                 m_parentForm.btnAddNew.Enabled = False
             Else
-                If String.IsNullOrEmpty(m_SelectedUserData.deleted_at) Then
+                If m_SelectedUserData.deleted_at Is Nothing Then
                     ' And binds tighter than OrElse, so the tabs are enabled when the record has
                     ' no external_id, or when it has one and editing external data is allowed.
                     If Not String.IsNullOrEmpty(m_SelectedUserData.external_id) AndAlso m_Settings.BAllowEditingExternalData OrElse String.IsNullOrEmpty(m_SelectedUserData.external_id) Then
@@ -741,7 +739,7 @@ Partial Public Class frmUsers
 
                 For Each item As Ralvaria.Forms.ItemWithID In lstGroupsUsers.SelectedItems
 
-                    If CType(m_lstGroupUsers.Find(Function(gu) gu.group_id = item.ID), GroupUserData) Is Nothing Then
+                    If CType(m_lstGroupUsers.Find(Function(gu As GroupUserData) gu.group_id = item.ID), GroupUserData) Is Nothing Then
 
                         Dim oGroupUser As New GroupUserData()
                         oGroupUser.user_id = m_ID
@@ -780,7 +778,7 @@ Partial Public Class frmUsers
 
                 For Each item As Ralvaria.Forms.ItemWithID In lstTimezones.SelectedItems
 
-                    If CType(m_lstTimezoneUsers.Find(Function(tu) tu.timezone_id = item.ID), TimezonesUserData) Is Nothing Then
+                    If CType(m_lstTimezoneUsers.Find(Function(tu As TimezonesUserData) tu.timezone_id = item.ID), TimezonesUserData) Is Nothing Then
 
                         Dim oTimezoneUser As New TimezonesUserData
                         oTimezoneUser.user_id = m_ID
@@ -814,7 +812,7 @@ Partial Public Class frmUsers
 
                 For Each item As Ralvaria.Forms.ItemWithID In lstVehicleTypes.SelectedItems
 
-                    If CType(m_lstVehicleTypesUsers.Find(Function(tu) tu.vehicle_type_id = item.ID), UserVehicleTypeData) Is Nothing Then
+                    If CType(m_lstVehicleTypesUsers.Find(Function(tu As UserVehicleTypeData) tu.vehicle_type_id = item.ID), UserVehicleTypeData) Is Nothing Then
 
                         Dim oVehicleTypeUser As New UserVehicleTypeData
                         oVehicleTypeUser.user_id = m_ID
@@ -862,7 +860,7 @@ Partial Public Class frmUsers
 
                     ' Duplicates are found by zone id alone. A zone already assigned is skipped
                     ' even when a different timezone is picked.
-                    If CType(m_lstZonesUsers.Find(Function(z) z.zone_id = item.ID), UserZoneData) Is Nothing Then
+                    If CType(m_lstZonesUsers.Find(Function(z As UserZoneData) z.zone_id = item.ID), UserZoneData) Is Nothing Then
 
                         Dim oZoneUser As New UserZoneData
                         oZoneUser.user_id = m_ID
@@ -1126,7 +1124,7 @@ Partial Public Class frmUsers
         oUser.first_name = txtFirstName.Text
         oUser.last_name = txtLastName.Text
         oUser.mi = txtMI.Text
-        oUser.gender = If(cboGender.SelectedIndex > 0, CStr(ItemWithID.GetComboIDValue(cboGender, Nothing)), "")
+        oUser.gender = NullToInteger(ItemWithID.GetComboIDValue(cboGender, Nothing), -1)
         oUser.company_id = NullToInteger(ItemWithID.GetComboIDValue(cboCompanies, Nothing), -1)
         oUser.current_zone_id = NullToInteger(ItemWithID.GetComboIDValue(cboCurrentZone, Nothing), -1)
         oUser.user_profile_id = NullToInteger(ItemWithID.GetComboIDValue(cboUserProfiles, Nothing), -1)
@@ -1185,7 +1183,7 @@ Partial Public Class frmUsers
 
         While lst.SelectedItems.Count > 0
             Dim item As ItemWithIDAndBaseData = CType(lst.SelectedItems(0), ItemWithIDAndBaseData)
-            Dim oEntry As BaseData = item.oBaseData
+            Dim oEntry As BaseData = item.Data
 
             m_lstGroupUsers.Remove(oEntry)
             m_lstZonesUsers.Remove(oEntry)
@@ -1257,5 +1255,166 @@ Partial Public Class frmUsers
             lstUserVehicleTypesSelected.Items.Add(New ItemWithIDAndBaseData(GetNameFromList(m_lstVehicleTypes, oVehicleTypeUser.vehicle_type_id), CStr(oVehicleTypeUser.id), oVehicleTypeUser))
         Next
     End Sub
+
+    ''' <summary>
+    ''' Shows the user's badges (m_lstBadges) with their badge type names, then their count.
+    ''' </summary>
+    Private Sub fillBadgeGrid()
+        dgvBadges.Rows.Clear()
+
+        For Each oBadge As BadgeData In m_lstBadges
+            dgvBadges.Rows.Add(oBadge.badge_no, oBadge.facility_code, If(oBadge.badge_type_id > 0, GetNameFromList(m_lstBadgeTypes, oBadge.badge_type_id), ""))
+        Next
+
+        UpdateUserBadgeCountLabel()
+    End Sub
+
+    Private Sub UpdateUserBadgeCountLabel()
+        lblUserBadgeCount.Text = "Badges: " & dgvBadges.Rows.Count
+    End Sub
+
+    Private Sub btnAddBadge_Click(sender As Object, e As EventArgs) Handles btnAddBadge.Click
+        txtNewUserBadgeNo.Text = ""
+        nudNewBadgeFacilityCode.Value = 1
+        pnlNewUserBadge.Show()
+        txtNewUserBadgeNo.Focus()
+    End Sub
+
+    Private Sub btnCancelNewBadge_Click(sender As Object, e As EventArgs) Handles btnCancelNewBadge.Click
+        pnlNewUserBadge.Hide()
+    End Sub
+
+    ''' <summary>
+    ''' The badge joins the user's list (saved with the user) only when ValidateBadgeAsync accepts
+    ''' it; a refused one has had its message shown there.
+    ''' </summary>
+    Private Async Sub btnSaveNewBadge_Click(sender As Object, e As EventArgs) Handles btnSaveNewBadge.Click
+        If txtNewUserBadgeNo.Text.Trim() = "" Then
+            SetFocusToTextBox(txtNewUserBadgeNo)
+            Return
+        End If
+
+        Dim oBadge As New BadgeData()
+        oBadge.id = -1
+        oBadge.user_id = m_ID
+        oBadge.badge_no = txtNewUserBadgeNo.Text.Trim()
+        oBadge.facility_code = nudNewBadgeFacilityCode.Value
+
+        Dim oResult As ErrorResult = Await ValidateBadgeAsync(oBadge)
+
+        If oResult.bRet Then
+            m_lstBadges.Add(oBadge)
+            fillBadgeGrid()
+            pnlNewUserBadge.Hide()
+            RecordIsDirtySub()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Shows the user's picture dependency, or the blank face when the user has none.
+    ''' </summary>
+    Private Sub PopulatePictureFromServer()
+        If m_picture IsNot Nothing AndAlso m_picture.picture IsNot Nothing AndAlso m_picture.picture.Length > 0 Then
+            Using ms As New IO.MemoryStream(m_picture.picture)
+                setImageIntoPicRect(New Bitmap(Image.FromStream(ms)), picEmp, m_picEmpRect)
+            End Using
+        Else
+            setImageIntoPicRect(My.Resources.blank_face, picEmp, m_picEmpRect)
+        End If
+    End Sub
+
+    Dim m_videoSource As IVideoSource = Nothing
+
+    ''' <summary>
+    ''' Stops the webcam and detaches it from VideoSource_NewFrame, and hides the capture panel.
+    ''' </summary>
+    Private Sub CaptureImageDestroy()
+        If m_videoSource IsNot Nothing Then
+            RemoveHandler m_videoSource.NewFrame, eh
+            m_videoSource.SignalToStop()
+            m_videoSource = Nothing
+        End If
+
+        pnlImageCapture.Hide()
+    End Sub
+
+    ''' <summary>
+    ''' Leaves a snapshot in progress without taking a picture.
+    ''' </summary>
+    Private Sub CancelSnap()
+        If pnlImageCapture.Visible OrElse m_videoSource IsNot Nothing Then
+            CaptureImageDestroy()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Puts a copy of the webcam's frame into the photo. Frames come from the camera's thread.
+    ''' </summary>
+    Private Sub VideoSource_NewFrame(sender As Object, eventArgs As NewFrameEventArgs)
+        Dim oFrame As Bitmap = CType(eventArgs.Frame.Clone(), Bitmap)
+
+        If picEmp.InvokeRequired Then
+            picEmp.BeginInvoke(Sub() setImageIntoPicRect(oFrame, picEmp, m_picEmpRect))
+        Else
+            setImageIntoPicRect(oFrame, picEmp, m_picEmpRect)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' One row per user-defined field (m_UDFs) with this user's value (m_lstUserUDFs); the row's
+    ''' Tag holds the field.
+    ''' </summary>
+    Private Sub fillUsersUDFs(bd As BaseData)
+        dgvUserUDFs.Rows.Clear()
+
+        If m_UDFs Is Nothing Then
+            Return
+        End If
+
+        For Each oUDF As UserDefinedData In m_UDFs
+            Dim oValue As UsersUDFsData = m_lstUserUDFs.Find(Function(u As UsersUDFsData) u.udf_id = oUDF.id)
+            Dim iRow As Integer = dgvUserUDFs.Rows.Add(oUDF.name, If(oValue Is Nothing, "", oValue.value))
+
+            dgvUserUDFs.Rows(iRow).Tag = oUDF
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Copies the grid's values into this user's UsersUDFsData entries, making an entry for a field
+    ''' that had none and now has a value.
+    ''' </summary>
+    Private Sub GetUDFValuesFromGrid()
+        For Each row As DataGridViewRow In dgvUserUDFs.Rows
+            Dim iUDF As Integer = CType(row.Tag, UserDefinedData).id
+            Dim sValue As String = NullToString(row.Cells(colUDFValue.Index).Value, "")
+            Dim oValue As UsersUDFsData = m_lstUserUDFs.Find(Function(u As UsersUDFsData) u.udf_id = iUDF)
+
+            If oValue Is Nothing AndAlso sValue <> "" Then
+                oValue = New UsersUDFsData()
+                oValue.udf_id = iUDF
+                m_lstUserUDFs.Add(oValue)
+            End If
+
+            If oValue IsNot Nothing Then
+                oValue.value = sValue
+            End If
+        Next
+    End Sub
+
+    Private Sub dgvUserUDFs_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles dgvUserUDFs.CellValueChanged
+        RecordIsDirtySub()
+    End Sub
+
+    ''' <summary>
+    ''' The badge printing a user record offers needs the server and the badge printer helper.
+    ''' </summary>
+    Private Function CheckDbAndDrawingViewer(ByRef sErr As String) As Boolean
+        If m_cXPEAPIService Is Nothing OrElse bp Is Nothing Then
+            sErr = "Badge printing is not available: no server or badge printer."
+            Return False
+        End If
+
+        Return True
+    End Function
 
 End Class

@@ -6,6 +6,11 @@ Namespace Ralvaria.Models
         Public Property id As Integer = -1
         Public Property deleted_at As Date?
         Public Property lstDependencies As New List(Of BaseDataDependency)
+        Public Property external_id As String
+
+        Public Shared Function GetTypeFromApplicationDataType(t As ApplicationDataTypes) As Type
+            Return modXPEModelDataTypes.GetTypeFromApplicationDataType(t)
+        End Function
 
         Public Overridable Function GetSingularName() As String
             Return Me.GetType().Name.Replace("Data", "")
@@ -82,7 +87,6 @@ Namespace Ralvaria.Models
         Public Property name As String
         Public Property guid As String
         Public Property door_id As Integer = -1
-        Public Property external_id As String
         Public Property notify_offline As Boolean
         Public Property reader_status As New ReaderStatusData
     End Class
@@ -134,7 +138,7 @@ Namespace Ralvaria.Models
 
     Public Class BadgeData : Inherits BaseData
         Public Property badge_no As String
-        Public Property facility_code As Integer
+        Public Property facility_code As String
         Public Property user_id As Integer = -1
         Public Property badge_type_id As Integer = -1
         Public Property activation_date As Date?
@@ -142,7 +146,6 @@ Namespace Ralvaria.Models
         Public Property pin As String
         Public Property pin_exempt As Boolean
         Public Property battery As Integer = -1
-        Public Property external_id As String
         Public Property badge_field_data_1 As String
         Public Property badge_field_data_2 As String
         Public Property badge_field_data_3 As String
@@ -206,9 +209,10 @@ Namespace Ralvaria.Models
         Public Property name As String
     End Class
 
-    Public Class UserOccupancyData
+    Public Class UserOccupancyData : Inherits BaseData
         Public Property current_zone As String
         Public Property last_seen_reader_name As String
+        Public Property current_zone_timestamp As Date?
     End Class
 
     Public Class UserData : Inherits BaseData
@@ -241,6 +245,27 @@ Namespace Ralvaria.Models
         Public Property badge_field_data_2 As String
         Public Property badge_field_data_3 As String
         Public Property user_occupancy As New UserOccupancyData
+        Public Property host_name As String
+        Public Property last_form_field_response As Date?
+
+        ''' <summary>The zone and reader the occupancy (the user's last-zone record) names.</summary>
+        Public ReadOnly Property current_zone As String
+            Get
+                Return user_occupancy?.current_zone
+            End Get
+        End Property
+
+        Public ReadOnly Property last_seen_reader_name As String
+            Get
+                Return user_occupancy?.last_seen_reader_name
+            End Get
+        End Property
+
+        ''' <summary>When the user entered the current zone, in local time as sFormat writes it; "" when unknown.</summary>
+        Public Function GetCurrentZoneTimestampAsLocalTime(sFormat As String) As String
+            Dim d As Date? = user_occupancy?.current_zone_timestamp
+            Return If(d.HasValue, d.Value.ToLocalTime().ToString(sFormat), "")
+        End Function
     End Class
 
     Public Class UserZoneData : Inherits BaseData
@@ -285,7 +310,7 @@ Namespace Ralvaria.Models
         Public Property host_name As String
     End Class
 
-    Public Class UserLastZoneData : Inherits BaseData
+    Public Class UserLastZoneData : Inherits UserOccupancyData
         Public Property user_id As Integer
         Public Property zone_id As Integer
     End Class
