@@ -304,10 +304,8 @@ Namespace Ralvaria.Models
         Public Property name As String
     End Class
 
-    Public Class HostData : Inherits BaseData
-        Public Property user_id As Integer
-        Public Property host_id As Integer
-        Public Property host_name As String
+    ''' <summary>The visitor's host: the user that host_id names.</summary>
+    Public Class HostData : Inherits UserData
     End Class
 
     Public Class UserLastZoneData : Inherits UserOccupancyData
