@@ -46,14 +46,14 @@ Namespace Ralvaria.Forms
         End Sub
     End Class
 
-    ''' <summary>A combo entry: the text shown and the record id behind it.</summary>
+    ''' <summary>A combo entry: the text shown and the record id behind it, kept as text.</summary>
     Public Class ItemWithID
         Public Property Name As String
-        Public Property ID As Integer
+        Public Property ID As String
 
         Public Sub New(sName As String, oID As Object)
             Name = sName
-            ID = CInt(oID)
+            ID = CStr(oID)
         End Sub
 
         Public Overrides Function ToString() As String
@@ -65,7 +65,7 @@ Namespace Ralvaria.Forms
             Dim iID As Integer = Utilities.modGeneral.NullToInteger(oID, -1)
             For i As Integer = 0 To cbo.Items.Count - 1
                 Dim itm As ItemWithID = TryCast(cbo.Items(i), ItemWithID)
-                If itm IsNot Nothing AndAlso itm.ID = iID Then
+                If itm IsNot Nothing AndAlso Utilities.modGeneral.NullToInteger(itm.ID, -1) = iID Then
                     cbo.SelectedIndex = i
                     Return
                 End If
