@@ -159,12 +159,14 @@ Public Class frmShowBadges
         Dim result As XPressEntry.ErrorResult = Await _restoreBadges.Invoke(lstBadges)
 
         Dim sErr As String = result.sErr
-        ' On failure the dialog stays open with the ticks kept, so the user can retry.
+        ' On failure the dialog shows the message and stays open with the ticks kept, so the user can retry.
         If result.bRet Then
             ' This must be set before Close, or the Closing handler would ask the keep-deleted
             ' question again.
             m_bSubmitting = True
             Me.Close()
+        Else
+            MsgBox(sErr)
         End If
     End Sub
 
