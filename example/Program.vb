@@ -21,11 +21,27 @@ Public Module Program
 
 End Module
 
+''' <summary>The host's settings store that the record forms are given (frmUsers keeps its printer settings there).</summary>
+Public Class ExampleSettings
+    Inherits Configuration.ApplicationSettingsBase
+
+    <Configuration.UserScopedSetting(), Configuration.DefaultSettingValue("")>
+    Public Property SerializedPrinterSettings As String
+        Get
+            Return CStr(Me("SerializedPrinterSettings"))
+        End Get
+        Set(value As String)
+            Me("SerializedPrinterSettings") = value
+        End Set
+    End Property
+End Class
+
 Public Class MainWindow
     Inherits Form
 
     Private ReadOnly m_server As XPressEntryServer
     Private ReadOnly m_settings As New cSettingsVariables()
+    Private ReadOnly m_appSettings As New ExampleSettings()
     Private WithEvents m_alarmTimer As New Timer() With {.Interval = 5000}
 
     Public Sub New(server As XPressEntryServer)
@@ -33,15 +49,15 @@ Public Class MainWindow
         Text = "XPressEntryForms example"
         Dim panel As New FlowLayoutPanel() With {.Dock = DockStyle.Fill, .FlowDirection = FlowDirection.TopDown}
         Controls.Add(panel)
-        AddButton(panel, "Users", Sub() OpenRecordForm(Function(ed) New frmUsers(m_server, ed, Nothing)))
-        AddButton(panel, "Groups", Sub() OpenRecordForm(Function(ed) New frmGroups(m_server, ed, Nothing)))
-        AddButton(panel, "Zones", Sub() OpenRecordForm(Function(ed) New frmZones(m_server, ed, Nothing)))
-        AddButton(panel, "Doors", Sub() OpenRecordForm(Function(ed) New frmDoors(m_server, ed, Nothing)))
-        AddButton(panel, "Roles", Sub() OpenRecordForm(Function(ed) New frmRoles(m_server, ed, Nothing)))
-        AddButton(panel, "Holidays", Sub() OpenRecordForm(Function(ed) New frmHolidays(m_server, ed, Nothing)))
-        AddButton(panel, "Pre-registrations", Sub() OpenRecordForm(Function(ed) New frmPreRegistration(m_server, ed, Nothing)))
-        AddButton(panel, "User profiles", Sub() OpenRecordForm(Function(ed) New frmUserProfiles(m_server, ed, Nothing)))
-        AddButton(panel, "Vehicle types", Sub() OpenRecordForm(Function(ed) New frmVehicleTypes(m_server, ed, Nothing)))
+        AddButton(panel, "Users", Sub() OpenRecordForm(Function(ed) New frmUsers(m_server, ed, m_appSettings)))
+        AddButton(panel, "Groups", Sub() OpenRecordForm(Function(ed) New frmGroups(m_server, ed, m_appSettings)))
+        AddButton(panel, "Zones", Sub() OpenRecordForm(Function(ed) New frmZones(m_server, ed, m_appSettings)))
+        AddButton(panel, "Doors", Sub() OpenRecordForm(Function(ed) New frmDoors(m_server, ed, m_appSettings)))
+        AddButton(panel, "Roles", Sub() OpenRecordForm(Function(ed) New frmRoles(m_server, ed, m_appSettings)))
+        AddButton(panel, "Holidays", Sub() OpenRecordForm(Function(ed) New frmHolidays(m_server, ed, m_appSettings)))
+        AddButton(panel, "Pre-registrations", Sub() OpenRecordForm(Function(ed) New frmPreRegistration(m_server, ed, m_appSettings)))
+        AddButton(panel, "User profiles", Sub() OpenRecordForm(Function(ed) New frmUserProfiles(m_server, ed, m_appSettings)))
+        AddButton(panel, "Vehicle types", Sub() OpenRecordForm(Function(ed) New frmVehicleTypes(m_server, ed, m_appSettings)))
         AddButton(panel, "Alarms", AddressOf OpenAlarms)
         AddButton(panel, "Reader status", AddressOf OpenReaderStatus)
         AddButton(panel, "Deleted badges", AddressOf OpenDeletedBadges)

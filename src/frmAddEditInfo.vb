@@ -138,6 +138,7 @@ Public Class frmAddEditInfo
             Return False
         End If
         m_frmRecord.DependenciesRemoved.Clear()
+        m_frmRecord.ID = bd.id
         m_frmRecord.PostSave()
         RefreshList()
         SelectRecord(bd.id)
