@@ -28,12 +28,15 @@ Namespace XPressEntry
             {GetType(GroupHolidayData), "group_holidays"}, {GetType(UserData), "users"}, {GetType(GroupUserData), "groups_users"},
             {GetType(UserZoneData), "users_zones"}, {GetType(TimezonesUserData), "timezones_users"},
             {GetType(UserVehicleTypeData), "vehicle_types_users"}, {GetType(UsersUDFsData), "users_udfs"},
-            {GetType(PictureData), "pictures"}, {GetType(LoginData), "logins"}, {GetType(HostData), "hosts"},
+            {GetType(PictureData), "pictures"}, {GetType(LoginData), "logins"}, {GetType(HostData), "users"},
             {GetType(UserLastZoneData), "user_last_zones"}, {GetType(FingerprintData), "fingerprints"},
             {GetType(ReaderData), "readers"}, {GetType(ReaderLocationData), "reader_locations"}, {GetType(AlarmActivityData), "alarms"}
         }
 
-        ''' <summary>The child tables GetDataObject fills lstDependencies from; they hold the parent's key (group_id, user_id).</summary>
+        ''' <summary>
+        ''' The rows GetDataObject fills lstDependencies from: those holding the record's key (group_id, user_id),
+        ''' or the one the record points at (a user's host_id names the HostData).
+        ''' </summary>
         Private Shared ReadOnly s_children As New Dictionary(Of Type, Type()) From {
             {GetType(GroupData), {GetType(GroupReaderData), GetType(GroupZoneData), GetType(GroupHolidayData)}},
             {GetType(UserData), {GetType(BadgeData), GetType(UserZoneData), GetType(GroupUserData), GetType(TimezonesUserData),
@@ -129,8 +132,13 @@ Namespace XPressEntry
                 Dim children As Type() = Nothing
                 If s_children.TryGetValue(tp, children) Then
                     For Each tpChild In children
-                        Dim sSql As String = "SELECT * FROM " & TableOf(tpChild) & " WHERE " & KeyOf(tp) & " = @id AND deleted_at IS NULL ORDER BY id"
-                        lst(0).lstDependencies.AddRange(ReadAll(cn, Nothing, sSql, P("@id", iID), tpChild).Select(Function(x) New BaseDataDependency(x)))
+                        Dim sKey As String = KeyOf(tp), iKey As Integer = iID
+                        If tpChild.GetProperty(sKey, PROPS) Is Nothing Then
+                            sKey = "id"
+                            iKey = CInt(tp.GetProperty(KeyOf(tpChild), PROPS).GetValue(lst(0)))
+                        End If
+                        Dim sSql As String = "SELECT * FROM " & TableOf(tpChild) & " WHERE " & sKey & " = @id AND deleted_at IS NULL ORDER BY id"
+                        lst(0).lstDependencies.AddRange(ReadAll(cn, Nothing, sSql, P("@id", iKey), tpChild).Select(Function(x) New BaseDataDependency(x)))
                     Next
                 End If
                 Return lst(0)

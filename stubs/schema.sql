@@ -43,7 +43,7 @@ CREATE TABLE IF NOT EXISTS users (id INTEGER PRIMARY KEY, first_name TEXT, last_
     address_zip TEXT, job_title TEXT, employee_no TEXT, company_id INTEGER, gender INTEGER, user_profile_id INTEGER,
     watch_list_id INTEGER, start_date TEXT, end_date TEXT, is_visitor INTEGER, is_host INTEGER, host_id INTEGER,
     current_zone_id INTEGER, last_seen_reader_id INTEGER, badge_field_data_1 TEXT, badge_field_data_2 TEXT,
-    badge_field_data_3 TEXT, deleted_at TEXT);
+    badge_field_data_3 TEXT, external_id TEXT, last_form_field_response TEXT, deleted_at TEXT);
 CREATE TABLE IF NOT EXISTS groups_users (id INTEGER PRIMARY KEY, group_id INTEGER, user_id INTEGER, deleted_at TEXT);
 CREATE TABLE IF NOT EXISTS users_zones (id INTEGER PRIMARY KEY, user_id INTEGER, zone_id INTEGER, timezone_id INTEGER, deleted_at TEXT);
 CREATE TABLE IF NOT EXISTS timezones_users (id INTEGER PRIMARY KEY, user_id INTEGER, timezone_id INTEGER, deleted_at TEXT);
@@ -51,8 +51,8 @@ CREATE TABLE IF NOT EXISTS vehicle_types_users (id INTEGER PRIMARY KEY, user_id 
 CREATE TABLE IF NOT EXISTS users_udfs (id INTEGER PRIMARY KEY, user_id INTEGER, udf_id INTEGER, value TEXT, deleted_at TEXT);
 CREATE TABLE IF NOT EXISTS pictures (id INTEGER PRIMARY KEY, user_id INTEGER, picture BLOB, deleted_at TEXT);
 CREATE TABLE IF NOT EXISTS logins (id INTEGER PRIMARY KEY, user_id INTEGER, name TEXT, deleted_at TEXT);
-CREATE TABLE IF NOT EXISTS hosts (id INTEGER PRIMARY KEY, user_id INTEGER, host_id INTEGER, host_name TEXT, deleted_at TEXT);
-CREATE TABLE IF NOT EXISTS user_last_zones (id INTEGER PRIMARY KEY, user_id INTEGER, zone_id INTEGER, deleted_at TEXT);
+CREATE TABLE IF NOT EXISTS user_last_zones (id INTEGER PRIMARY KEY, user_id INTEGER, zone_id INTEGER, current_zone TEXT,
+    last_seen_reader_name TEXT, current_zone_timestamp TEXT, deleted_at TEXT);
 CREATE TABLE IF NOT EXISTS fingerprints (id INTEGER PRIMARY KEY, user_id INTEGER, deleted_at TEXT);
 
 -- Readers: which are connected is data (connected 1/0); their reported status and locations.

@@ -34,7 +34,9 @@ Public Class ServerStandInTests
         Sql("INSERT INTO holidays (id, name, description, start_date, end_date, repeat_yearly) VALUES (3, 'New Year', NULL, '2024-12-31', '2025-01-01 12:30:00', 1);" &
             "INSERT INTO badges (id, badge_no, user_id, activation_date, pin_exempt) VALUES (5, 'B5', NULL, NULL, 0);" &
             "INSERT INTO readers (id, name, guid, notify_offline, connected) VALUES (8, 'R8', 'g8', 1, 1), (9, 'R9', 'g9', 0, 0);" &
-            "INSERT INTO reader_statuses (reader_id, last_synced_at, battery_level) VALUES (8, '2024-05-06 07:08:09', 55);")
+            "INSERT INTO reader_statuses (reader_id, last_synced_at, battery_level) VALUES (8, '2024-05-06 07:08:09', 55);" &
+            "INSERT INTO users (id, first_name, host_id) VALUES (1, 'Hal', -1), (2, 'Vic', 1); INSERT INTO badges (badge_no, user_id) VALUES ('B6', 2);" &
+            "INSERT INTO user_last_zones (user_id, current_zone) VALUES (2, 'Lobby'); INSERT INTO users_zones (user_id, zone_id, deleted_at) VALUES (2, 4, '2024-01-01');")
         Dim h As HolidayData = DirectCast(Find(ApplicationDataTypes.HOLIDAYS, " deleted_at IS NULL ").Single(), HolidayData)
         Assert.Equal({3, 2024, 12, 31}, {h.id, h.start_date.Year, h.start_date.Month, h.start_date.Day})
         Assert.Equal(New Date(2025, 1, 1, 12, 30, 0), h.end_date)
@@ -43,7 +45,10 @@ Public Class ServerStandInTests
         Dim b As BadgeData = DirectCast(m_server.GetDataObject(ApplicationDataTypes.BADGES, 5, ""), BadgeData)
         Assert.Equal({"B5", "-1", "False"}, {b.badge_no, CStr(b.user_id), CStr(b.pin_exempt)})
         Assert.Null(b.activation_date)
-        Assert.Null(m_server.GetDataObject(ApplicationDataTypes.BADGES, 6, ""))
+        Assert.Null(m_server.GetDataObject(ApplicationDataTypes.BADGES, 9, ""))
+        Dim deps As List(Of BaseData) = m_server.GetDataObject(ApplicationDataTypes.USERS, 2, "").lstDependencies.Select(Function(d) d.data).ToList()
+        Assert.Equal({"BadgeData", "HostData", "UserLastZoneData"}, deps.Select(Function(d) d.GetType().Name))
+        Assert.Equal({"B6", "Hal", "Lobby"}, {CType(deps(0), BadgeData).badge_no, CType(deps(1), HostData).first_name, CType(deps(2), UserLastZoneData).current_zone})
         Dim readers As List(Of ReaderData) = m_server.GetAllHandhelds(m_sErr)
         Assert.Equal({"R8", "R9"}, readers.Select(Function(r) r.name))
         Assert.Equal(55, readers(0).reader_status.battery_level)
