@@ -1181,8 +1181,8 @@ Partial Public Class frmUsers
             Return
         End If
 
-        While lst.SelectedItems.Count > 0
-            Dim item As ItemWithIDAndBaseData = CType(lst.SelectedItems(0), ItemWithIDAndBaseData)
+        ' A copy of the selection: under Mono, removing an item drops the rest of the selection.
+        For Each item As ItemWithIDAndBaseData In lst.SelectedItems.Cast(Of ItemWithIDAndBaseData).ToList()
             Dim oEntry As BaseData = item.Data
 
             m_lstGroupUsers.Remove(oEntry)
@@ -1196,7 +1196,7 @@ Partial Public Class frmUsers
             End If
 
             lst.Items.Remove(item)
-        End While
+        Next
 
         RecordIsDirtySub()
     End Sub
