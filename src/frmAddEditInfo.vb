@@ -137,9 +137,9 @@ Public Class frmAddEditInfo
             ShowMessage(sErr)
             Return False
         End If
-        m_frmRecord.DependenciesRemoved.Clear()
         m_frmRecord.ID = bd.id
         m_frmRecord.PostSave()
+        m_frmRecord.DependenciesRemoved.Clear()
         RefreshList()
         SelectRecord(bd.id)
         Return True
