@@ -219,7 +219,13 @@ Namespace Ralvaria.Models
         Public Property first_name As String
         Public Property last_name As String
         Public Property mi As String
-        Public Property full_name As String
+
+        ''' <summary>First and last name, as the server derives it (a host's name shows it).</summary>
+        Public ReadOnly Property full_name As String
+            Get
+                Return Trim(first_name & " " & last_name)
+            End Get
+        End Property
         Public Property email As String
         Public Property telephone As String
         Public Property telephone_cell As String
