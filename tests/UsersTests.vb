@@ -7,6 +7,7 @@ Imports Ralvaria.Models
 Imports XPressEntry
 
 ''' <summary>The Users jobs: the common editor drives a real frmUsers on a data file of its own; results are read back from the file.</summary>
+<Collection("Signed-in login")>
 Public Class UsersTests
     Implements IDisposable
 
@@ -44,7 +45,7 @@ Public Class UsersTests
             "INSERT INTO watch_lists (id, name) VALUES (1, 'VIP');" &
             "INSERT INTO badge_types (id, name) VALUES (1, 'Prox');" &
             "INSERT INTO udfs (id, name) VALUES (1, 'Shirt'), (2, 'Parking');" &
-            "INSERT INTO users (id, first_name, last_name, full_name, employee_no) VALUES (3, 'Ann', 'Lee', 'Ann Lee', 'E3'), (4, 'Hal', 'Host', 'Hal Host', 'E4');")
+            "INSERT INTO users (id, first_name, last_name, employee_no) VALUES (3, 'Ann', 'Lee', 'E3'), (4, 'Hal', 'Host', 'E4');")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -76,13 +77,33 @@ Public Class UsersTests
         Return lst
     End Function
 
+    ''' <summary>
+    ''' Takes what the forms post back after an await, to run on the test's thread when PumpUntil pumps
+    ''' (Mono's Windows Forms context posts to the thread that first made a control, maybe another test's,
+    ''' and is put in place as controls are made, so this one is set just before a form starts its work).
+    ''' </summary>
+    Private Class PumpContext
+        Inherits SynchronizationContext
+        Public ReadOnly Posted As New Concurrent.ConcurrentQueue(Of Action)
+
+        Public Overrides Sub Post(d As SendOrPostCallback, state As Object)
+            Posted.Enqueue(Sub() d(state))
+        End Sub
+
+        Public Overrides Function CreateCopy() As SynchronizationContext
+            Return Me
+        End Function
+    End Class
+
+    Private ReadOnly m_context As New PumpContext()
+
     ''' <summary>Opens frmUsers in the editor, as the example does, and waits for its lists.</summary>
     Private Sub Open()
-        SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         m_ed = New frmAddEditInfo(m_server, m_settings)
         m_ed.ShowMessage = Sub(s) m_messages.Add(s)
         m_frm = New frmUsers(m_server, m_ed, m_appSettings)
         m_ed.HostForm(m_frm)
+        SynchronizationContext.SetSynchronizationContext(m_context)
         m_ed.Show()
         PumpUntil(Function() m_frm.cboGender.Items.Count > 0 AndAlso m_ed.lstRecords.Items.Count > 0)
     End Sub
@@ -91,6 +112,10 @@ Public Class UsersTests
         Dim sw As Stopwatch = Stopwatch.StartNew()
         Do
             Application.DoEvents()
+            Dim posted As Action = Nothing
+            While m_context.Posted.TryDequeue(posted)
+                posted()
+            End While
             If done() Then Exit Do
             Thread.Sleep(5)
         Loop While sw.ElapsedMilliseconds < 10000
@@ -105,6 +130,7 @@ Public Class UsersTests
             If TypeOf ctl Is TabPage Then CType(ctl.Parent, TabControl).SelectedTab = CType(ctl, TabPage)
             ctl = ctl.Parent
         End While
+        SynchronizationContext.SetSynchronizationContext(m_context)
         btn.PerformClick()
         Application.DoEvents()
     End Sub
