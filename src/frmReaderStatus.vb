@@ -368,7 +368,7 @@ Public Class frmReaderStatus
 
     End Sub
 
-    Private Sub cmsReaderStatus_Opening(sender As Object, e As CancelEventArgs)
+    Private Sub cmsReaderStatus_Opening(sender As Object, e As CancelEventArgs) Handles cmdReaderStatus.Opening
         If Not LoggedInUser.IsAdmin() Then
             e.Cancel = True
             ' Non-admins never see this menu.
