@@ -547,7 +547,7 @@ Public Class frmAlarms
         sOut = sWhere.Replace("Convert([Timestamp], 'System.String')", "Convert(VARCHAR(19), Timestamp, 120)")
 
         'SQLite records datetime as UTC string, convert to UTC string for compare.
-        Dim datetimePattern As String = "'([^']+)'"
+        Dim datetimePattern As String = "'(%?\d{1,2}/\d{1,2}/\d{4} \d{1,2}:\d{2}:\d{2} [AP]M%?)'"
         Dim regex As New Regex(datetimePattern)
         Dim matches As MatchCollection = regex.Matches(sOut)
 
@@ -582,6 +582,8 @@ Public Class frmAlarms
             ' Handle conversion of filter timestamps to proper format for UTC db
             Dim convertedTimes As String = ConvertFilterTimestamps(sFilter)
             sWhere &= convertedTimes
+        Else
+            sWhere &= sFilter
         End If
 
         ' Handle searchbox conditions here
