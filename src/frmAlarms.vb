@@ -332,7 +332,7 @@ Public Class frmAlarms
                 For Each row As DataGridViewRow In dgv.Rows
                     For Each cell As DataGridViewCell In row.Cells
                         If cell.Value IsNot Nothing Then
-                            writer.Write("""" & cell.Value.ToString().Replace("""", """""").Replace(",", "\,") & """")
+                            writer.Write("""" & cell.Value.ToString().Replace("""", """""") & """")
                         End If
                         If (cell.OwningColumn.Index <> dgv.Columns.Count - 1) Then 'Not the last column, add comma
                             writer.Write(",")
