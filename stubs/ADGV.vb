@@ -29,6 +29,26 @@ Namespace Zuby.ADGV
             End Set
         End Property
 
+        ''' <summary>
+        ''' Setting the same BindingSource again rebinds the grid, so that its columns follow a new
+        ''' DataSource or DataMember of that BindingSource, as they do on .NET; Mono's grid only
+        ''' builds them when its own DataSource changes.
+        ''' </summary>
+        Public Shadows Property DataSource As Object
+            Get
+                Return MyBase.DataSource
+            End Get
+            Set(value As Object)
+                If value IsNot Nothing AndAlso value Is MyBase.DataSource Then MyBase.DataSource = Nothing
+                MyBase.DataSource = value
+            End Set
+        End Property
+
+        ''' <summary>Mono's grid leaves the current cell of a row that a reset has already removed.</summary>
+        Protected Overrides Sub OnCellLeave(e As DataGridViewCellEventArgs)
+            If e.RowIndex < Rows.Count Then MyBase.OnCellLeave(e)
+        End Sub
+
         Public Sub SetDoubleBuffered()
             DoubleBuffered = True
         End Sub
