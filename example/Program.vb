@@ -115,11 +115,11 @@ Public Class MainWindow
         frm.ShowDialog(Me)
     End Sub
 
-    ''' <summary>Restores the given badges through the server stand-in.</summary>
+    ''' <summary>Restores the given badges (the dialog hands their ids) through the server stand-in.</summary>
     Private Function RestoreBadges(lst As List(Of BaseData)) As Task(Of ErrorResult)
         Dim sErr As String = ""
         For Each bd In lst
-            If Not m_server.RestoreDataObject(bd, sErr) Then Return Task.FromResult(New ErrorResult(False, sErr))
+            If Not m_server.RestoreDataObject(New BadgeData With {.id = bd.id}, sErr) Then Return Task.FromResult(New ErrorResult(False, sErr))
         Next
         Return Task.FromResult(New ErrorResult(True, ""))
     End Function

@@ -103,11 +103,10 @@ Public Class frmShowBadges
         'pin
         If m_settings.BShowBadgePINInGrid = True Then
             dgvBadges.Columns("colPIN").Visible = True
-            ' Column lookup by name ignores case, so this finds colPinExempt.
-            dgvBadges.Columns("colPINExempt").Visible = True
+            dgvBadges.Columns("colPinExempt").Visible = True
         Else
             dgvBadges.Columns("colPIN").Visible = False
-            dgvBadges.Columns("colPINExempt").Visible = False
+            dgvBadges.Columns("colPinExempt").Visible = False
         End If
 
         'facility code

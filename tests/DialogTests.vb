@@ -47,6 +47,44 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub TickedBadgesAreRestoredThroughTheCallersFunction()
+        Dim sFile As String = Path.Combine(Path.GetTempPath(), "badges-" & Guid.NewGuid().ToString("N") & ".db")
+        Dim server As New XPressEntry.XPressEntryServer(sFile)
+        Dim sErr As String = ""
+        Dim bt As New Ralvaria.Models.BadgeTypeData With {.name = "Tag", .badges_contain_battery = True}
+        server.UpdateOrCreateDataObject(bt, sErr)
+        For Each sNo In {"100", "200"}
+            Dim b As New Ralvaria.Models.BadgeData With {.badge_no = sNo, .facility_code = "7", .pin = "1234", .battery = 51, .badge_type_id = bt.id}
+            server.UpdateOrCreateDataObject(b, sErr)
+            server.DeleteDataObject(b, sErr)
+        Next
+        Dim deleted = server.FindDataObjects(Ralvaria.Models.ApplicationDataTypes.BADGES, " deleted_at IS NOT NULL ", -1, -1, "badge_no", sErr, "")
+        ' The restore function as the example gives it: each handed badge restored through the server.
+        Dim dlg As New frmShowBadges(Function(lst)
+                                         For Each bd In lst
+                                             server.RestoreDataObject(New Ralvaria.Models.BadgeData With {.id = bd.id}, sErr)
+                                         Next
+                                         Return Task.FromResult(New XPressEntry.ErrorResult())
+                                     End Function)
+        dlg.fillBadgeGrid(server.FindDataObjects(Ralvaria.Models.ApplicationDataTypes.BADGETYPE, "", -1, -1, "", sErr, ""), deleted, New XPressEntry.cSettingsVariables(), True)
+        dlg.Show()
+        Dim row As DataGridViewRow = dlg.dgvBadges.Rows(1)
+        Assert.Equal("200", row.Cells("colBadges").Value)
+        Assert.Equal("7", row.Cells("colFacilityCode").Value)
+        Assert.Equal("1234", row.Cells("colPIN").Value)
+        Assert.Equal("80%", row.Cells("colBattery").Value)
+        Assert.Equal(CStr(bt.id), row.Cells("colBadgeType").Value)
+        row.Cells("colRestore").Value = True
+        dlg.btnSubmit.PerformClick()
+        Application.DoEvents()
+        Assert.True(dlg.IsDisposed)
+        Dim stillDeleted = server.FindDataObjects(Ralvaria.Models.ApplicationDataTypes.BADGES, " deleted_at IS NOT NULL ", -1, -1, "", sErr, "")
+        Assert.Equal({"100"}, stillDeleted.Select(Function(b) CType(b, Ralvaria.Models.BadgeData).badge_no).ToArray())
+        Microsoft.Data.Sqlite.SqliteConnection.ClearAllPools()
+        File.Delete(sFile)
+    End Sub
+
+    <Fact>
     Public Sub ClosingWithoutSubmittingAsksToKeepTheBadgesDeleted()
         Dim calls As New List(Of List(Of Ralvaria.Models.BaseData))
         Dim dlg As New frmShowBadges(Function(lst)
