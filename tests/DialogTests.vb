@@ -60,7 +60,9 @@ Public Class DialogTests
         Next
         Dim deleted = server.FindDataObjects(Ralvaria.Models.ApplicationDataTypes.BADGES, " deleted_at IS NOT NULL ", -1, -1, "badge_no", sErr, "")
         ' The restore function as the example gives it: each handed badge restored through the server.
+        Dim bServerBusy As Boolean = True
         Dim dlg As New frmShowBadges(Function(lst)
+                                         If bServerBusy Then Return Task.FromResult(New XPressEntry.ErrorResult(False, "busy"))
                                          For Each bd In lst
                                              server.RestoreDataObject(New Ralvaria.Models.BadgeData With {.id = bd.id}, sErr)
                                          Next
@@ -75,6 +77,13 @@ Public Class DialogTests
         Assert.Equal("80%", row.Cells("colBattery").Value)
         Assert.Equal(CStr(bt.id), row.Cells("colBadgeType").Value)
         row.Cells("colRestore").Value = True
+        ' A refused restore shows its message and keeps the dialog open.
+        Dim answered As Func(Of Boolean) = AnswerMessageBox(DialogResult.OK)
+        dlg.btnSubmit.PerformClick()
+        Application.DoEvents()
+        Assert.True(answered())
+        Assert.False(dlg.IsDisposed)
+        bServerBusy = False
         dlg.btnSubmit.PerformClick()
         Application.DoEvents()
         Assert.True(dlg.IsDisposed)
@@ -103,19 +112,22 @@ Public Class DialogTests
     End Sub
 
     ''' <summary>Answers the next message box from a timer that ticks inside its modal loop.</summary>
-    Friend Shared Sub AnswerMessageBox(answer As DialogResult)
+    Friend Shared Function AnswerMessageBox(answer As DialogResult) As Func(Of Boolean)
+        Dim bAnswered As Boolean = False
         Dim t As New Timer() With {.Interval = 100}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms
                                    If f.GetType().Name.Contains("MessageBox") Then
                                        t.Stop()
+                                       bAnswered = True
                                        f.DialogResult = answer
                                        Exit For
                                    End If
                                Next
                            End Sub
         t.Start()
-    End Sub
+        Return Function() bAnswered
+    End Function
 
     Private Sub DoubleClick(ctl As Control)
         If TypeOf ctl Is TextBox Then
