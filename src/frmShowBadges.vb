@@ -103,11 +103,10 @@ Public Class frmShowBadges
         'pin
         If m_settings.BShowBadgePINInGrid = True Then
             dgvBadges.Columns("colPIN").Visible = True
-            ' Column lookup by name ignores case, so this finds colPinExempt.
-            dgvBadges.Columns("colPINExempt").Visible = True
+            dgvBadges.Columns("colPinExempt").Visible = True
         Else
             dgvBadges.Columns("colPIN").Visible = False
-            dgvBadges.Columns("colPINExempt").Visible = False
+            dgvBadges.Columns("colPinExempt").Visible = False
         End If
 
         'facility code
@@ -159,12 +158,14 @@ Public Class frmShowBadges
         Dim result As XPressEntry.ErrorResult = Await _restoreBadges.Invoke(lstBadges)
 
         Dim sErr As String = result.sErr
-        ' On failure the dialog stays open with the ticks kept, so the user can retry.
+        ' On failure the dialog shows the message and stays open with the ticks kept, so the user can retry.
         If result.bRet Then
             ' This must be set before Close, or the Closing handler would ask the keep-deleted
             ' question again.
             m_bSubmitting = True
             Me.Close()
+        Else
+            MsgBox(sErr)
         End If
     End Sub
 
