@@ -44,11 +44,6 @@ Namespace Zuby.ADGV
             End Set
         End Property
 
-        ''' <summary>Mono's grid leaves the current cell of a row that a reset has already removed.</summary>
-        Protected Overrides Sub OnCellLeave(e As DataGridViewCellEventArgs)
-            If e.RowIndex < Rows.Count Then MyBase.OnCellLeave(e)
-        End Sub
-
         Public Sub SetDoubleBuffered()
             DoubleBuffered = True
         End Sub
