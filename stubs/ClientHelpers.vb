@@ -33,7 +33,7 @@ Namespace XPressEntry
         ''' <summary>The reader's latest reported location, "" when there is none.</summary>
         Public Shared Function GetReaderLocationFromReaderID(api As IXPressEntryAPI, iReaderID As Integer) As String
             Dim sErr As String = ""
-            Dim lst As List(Of BaseData) = api.FindDataObjects(ApplicationDataTypes.READERLOCATIONS, " reader_id = " & iReaderID, 1, 0, "id DESC", sErr, "")
+            Dim lst As List(Of BaseData) = api.FindDataObjects(ApplicationDataTypes.READERLOCATIONS, " reader_id = @reader_id ", New Dictionary(Of String, Object) From {{"@reader_id", iReaderID}}, "id DESC", sErr)
             If lst Is Nothing OrElse lst.Count = 0 Then Return ""
             Return DirectCast(lst(0), ReaderLocationData).gps_location
         End Function

@@ -165,6 +165,20 @@ Public Class AlarmsTests
     End Sub
 
     <Fact>
+    Public Sub AcknowledgesAllAfterItsQuestion()
+        Dim frm = Open(3, "UPDATE alarms SET acknowledged_by = ':2:' WHERE id = 1")
+        DialogTests.AnswerMessageBox(DialogResult.No)
+        frm.tsbAcknowledgeAll.PerformClick()
+        Assert.Equal(0L, Sql(m_sFile, "SELECT COUNT(*) FROM alarms WHERE acknowledged_by LIKE '%:1:%'"))
+        Assert.True(frm.tsbAcknowledgeAll.Enabled)
+        DialogTests.AnswerMessageBox(DialogResult.Yes)
+        frm.tsbAcknowledgeAll.PerformClick()
+        Assert.Equal(":2:1:", Sql(m_sFile, "SELECT acknowledged_by FROM alarms WHERE id = 1"))
+        Assert.Equal(3L, Sql(m_sFile, "SELECT COUNT(*) FROM alarms WHERE acknowledged_by LIKE '%:1:%'"))
+        Assert.False(frm.tsbAcknowledgeAll.Enabled)
+    End Sub
+
+    <Fact>
     Public Sub ShowsTheDetailsOfTheSelectedRows()
         Dim frm = Open(3)
         frm.adgvAlarms.ClearSelection()
