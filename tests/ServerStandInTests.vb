@@ -4,7 +4,6 @@ Imports Ralvaria.Models
 Imports XPressEntry
 
 ''' <summary>The server stand-in's rules, each on a data file of its own.</summary>
-<Collection("Signed-in login")>
 Public Class ServerStandInTests
     Implements IDisposable
 

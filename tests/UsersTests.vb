@@ -7,7 +7,6 @@ Imports Ralvaria.Models
 Imports XPressEntry
 
 ''' <summary>The Users jobs: the common editor drives a real frmUsers on a data file of its own; results are read back from the file.</summary>
-<Collection("Signed-in login")>
 Public Class UsersTests
     Implements IDisposable
 
