@@ -374,4 +374,55 @@ Public Class UsersTests
         Assert.Equal({"Given", "Area: "}, {m_frm.lblFirstName.Text, m_frm.lblUserCurrentZoneTimestamp.Text})
     End Sub
 
+    <Fact>
+    Public Sub AddingWhatTheUserAlreadyHasAddsOnlyTheRest()
+        Sql("INSERT INTO groups_users (group_id, user_id) VALUES (1, 3); INSERT INTO users_zones (user_id, zone_id, timezone_id) VALUES (3, 1, 1);" &
+            "INSERT INTO timezones_users (user_id, timezone_id) VALUES (3, 1); INSERT INTO vehicle_types_users (user_id, vehicle_type_id) VALUES (3, 1);")
+        Open()
+        m_ed.SelectRecord(3)
+        Click(m_frm.btnGroupsUsersAdd)
+        Assert.False(m_ed.btnSave.Enabled)
+        Pick(m_frm.lstGroupsUsers, "Staff", "Night")
+        Click(m_frm.btnGroupsUsersAdd)
+        Pick(m_frm.lstZones, "Lobby")
+        Pick(m_frm.lstUsersZonesTimezones, "Late")
+        Click(m_frm.btnUsersZonesAdd)
+        Pick(m_frm.lstTimezones, "Day", "Late")
+        Click(m_frm.btnUserTimezonesAdd)
+        Pick(m_frm.lstVehicleTypes, "Car", "Van")
+        Click(m_frm.btnUserVehicleTypesAdd)
+        Assert.Equal({"Staff", "Night", "Lobby (Day)", "Day", "Late", "Car", "Van"},
+                     {m_frm.lstGroupsUsersSelected, m_frm.lstUsersZonesSelected, m_frm.lstUserTimezonesSelected, m_frm.lstUserVehicleTypesSelected}.SelectMany(Function(l) Texts(l.Items)))
+        Save()
+        Assert.Equal({"1", "2"}, Rows("SELECT group_id FROM groups_users ORDER BY id"))
+        Assert.Equal({"1|1"}, Rows("SELECT zone_id, timezone_id FROM users_zones"))
+        Assert.Equal({"1", "2"}, Rows("SELECT timezone_id FROM timezones_users ORDER BY id"))
+        Assert.Equal({"1", "2"}, Rows("SELECT vehicle_type_id FROM vehicle_types_users ORDER BY id"))
+    End Sub
+
+    <Fact>
+    Public Sub ANewUsersBadgeNumbersAreFreeUnlessHeldOrAlreadyAdded()
+        Sql("INSERT INTO users (id, first_name, last_name, deleted_at) VALUES (5, 'Gone', 'Away', '2024-01-01');" &
+            "INSERT INTO badges (badge_no, facility_code, user_id, deleted_at) VALUES ('D1', '1', 5, NULL), ('X1', '1', 4, '2024-01-01'), ('B9', '1', 4, NULL);")
+        Open()
+        AddBadge(" ", 1)
+        Assert.True(m_frm.pnlNewUserBadge.Visible)
+        For Each badge In {"D1", "X1", "B'7"}
+            AddBadge(badge, 1)
+            PumpUntil(Function() Not m_frm.pnlNewUserBadge.Visible)
+        Next
+        AddBadge("B9", 2)
+        PumpUntil(Function() Not m_frm.pnlNewUserBadge.Visible)
+        AddBadge("D1", 1)
+        PumpUntil(Function() m_server.LastErrorMessage <> "")
+        Assert.Equal("Badge already added for the user!", m_server.LastErrorMessage)
+        Assert.Equal("Badges: 4", m_frm.lblUserBadgeCount.Text)
+        m_frm.txtFirstName.Text = "Nia"
+        m_frm.txtLastName.Text = "New"
+        Save()
+        Assert.Equal({"D1|1", "X1|1", "B'7|1", "B9|2"}, Rows("SELECT badge_no, facility_code FROM badges WHERE user_id = 6 ORDER BY id"))
+        Assert.Equal({"D1", "X1", "B'7", "B9"}, m_server.NotifiedBadges.Select(Function(b) b.badge_no))
+        Assert.Empty(Rows("SELECT id FROM users_udfs"))
+    End Sub
+
 End Class
