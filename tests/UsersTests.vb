@@ -2,7 +2,6 @@ Imports System.Configuration
 Imports System.Threading
 Imports Microsoft.Data.Sqlite
 Imports Ralvaria.Authentication
-Imports Ralvaria.Forms
 Imports Ralvaria.Models
 Imports XPressEntry
 
@@ -150,6 +149,17 @@ Public Class UsersTests
         Assert.True(m_ed.SaveRecord(), String.Join(" ", m_messages))
     End Sub
 
+    Private Function Grid(dgv As DataGridView) As String()
+        Return dgv.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))).ToArray()
+    End Function
+
+    Private Sub AddBadge(sNo As String, iFacility As Integer)
+        Click(m_frm.btnAddBadge)
+        m_frm.txtNewUserBadgeNo.Text = sNo
+        m_frm.nudNewBadgeFacilityCode.Value = iFacility
+        Click(m_frm.btnSaveNewBadge)
+    End Sub
+
     <Fact>
     Public Sub ListsLoadAndTheFilterNarrowsTheUsers()
         Open()
@@ -167,17 +177,6 @@ Public Class UsersTests
         m_ed.txtFilter.Text = "lee, ann"
         Assert.Equal({"E3 Lee Ann"}, Texts(m_ed.lstRecords.Items))
         Assert.Empty(m_messages)
-    End Sub
-
-    Private Function Grid(dgv As DataGridView) As String()
-        Return dgv.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))).ToArray()
-    End Function
-
-    Private Sub AddBadge(sNo As String, iFacility As Integer)
-        Click(m_frm.btnAddBadge)
-        m_frm.txtNewUserBadgeNo.Text = sNo
-        m_frm.nudNewBadgeFacilityCode.Value = iFacility
-        Click(m_frm.btnSaveNewBadge)
     End Sub
 
     <Fact>
@@ -387,15 +386,18 @@ Public Class UsersTests
         Pick(m_frm.lstZones, "Lobby")
         Pick(m_frm.lstUsersZonesTimezones, "Late")
         Click(m_frm.btnUsersZonesAdd)
+        Pick(m_frm.lstZones, "Lobby", "Lab")
+        Pick(m_frm.lstUsersZonesTimezones)
+        Click(m_frm.btnUsersZonesAdd)
         Pick(m_frm.lstTimezones, "Day", "Late")
         Click(m_frm.btnUserTimezonesAdd)
         Pick(m_frm.lstVehicleTypes, "Car", "Van")
         Click(m_frm.btnUserVehicleTypesAdd)
-        Assert.Equal({"Staff", "Night", "Lobby (Day)", "Day", "Late", "Car", "Van"},
+        Assert.Equal({"Staff", "Night", "Lobby (Day)", "Lab", "Day", "Late", "Car", "Van"},
                      {m_frm.lstGroupsUsersSelected, m_frm.lstUsersZonesSelected, m_frm.lstUserTimezonesSelected, m_frm.lstUserVehicleTypesSelected}.SelectMany(Function(l) Texts(l.Items)))
         Save()
         Assert.Equal({"1", "2"}, Rows("SELECT group_id FROM groups_users ORDER BY id"))
-        Assert.Equal({"1|1"}, Rows("SELECT zone_id, timezone_id FROM users_zones"))
+        Assert.Equal({"1|1", "2|-1"}, Rows("SELECT zone_id, timezone_id FROM users_zones ORDER BY id"))
         Assert.Equal({"1", "2"}, Rows("SELECT timezone_id FROM timezones_users ORDER BY id"))
         Assert.Equal({"1", "2"}, Rows("SELECT vehicle_type_id FROM vehicle_types_users ORDER BY id"))
     End Sub
