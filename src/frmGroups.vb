@@ -244,7 +244,7 @@ Public Class frmGroups
                         sDisplay &= " (" & tz.name & ")"
                     End If
                     ' The row carries the entry's id; the remove handlers match rows back to
-                    ' entries by comparing this id with BaseData.ID.
+                    ' entries by this id, and new rows (id -1) by the entry they carry.
                     Me.lstGroupsReadersSelected.Items.Add(New ItemWithIDAndBaseData(sDisplay, gReader.id, m_groupData))
                 End If
             Next
@@ -559,7 +559,7 @@ Public Class frmGroups
             If lstGroupsReadersSelected.SelectedIndex > -1 Then
                 For Each gs As ItemWithIDAndBaseData In lstGroupsReadersSelected.SelectedItems
                     grp = DirectCast(m_lstGroupReadersSelected.Find(Function(ByVal gReader As BaseData)
-                                                                        Return gReader.ID = gs.ID
+                                                                        Return If(gs.ID = -1, gReader Is gs.Data, gReader.ID = gs.ID)
                                                                     End Function), GroupReaderData)
                     m_lstGroupReadersSelected.Remove(grp)
                     m_lstGroupDependencies.Remove(grp)
@@ -585,14 +585,14 @@ Public Class frmGroups
             If lstGroupsZonesSelected.SelectedIndex > -1 Then
                 For Each gs As ItemWithIDAndBaseData In lstGroupsZonesSelected.SelectedItems
                     grp = DirectCast(m_lstGroupZonesSelected.Find(Function(ByVal gZone As BaseData)
-                                                                      Return gZone.ID = gs.ID
+                                                                      Return If(gs.ID = -1, gZone Is gs.Data, gZone.ID = gs.ID)
                                                                   End Function), GroupZoneData)
                     m_lstGroupZonesSelected.Remove(grp)
                     m_lstGroupDependencies.Remove(grp)
                     DependenciesRemoved.Add(grp)
                     ' Deselected zones go back to the unassigned list under their displayed name,
                     ' which includes any timezone suffix.
-                    Me.lstGroupsZonesNotSelected.Items.Add(New ListItemWithID(gs.Name, -1))
+                    Me.lstGroupsZonesNotSelected.Items.Add(New ListItemWithID(gs.Name, grp.zone_id))
                 Next
                 While lstGroupsZonesSelected.SelectedItems.Count > 0
                     lstGroupsZonesSelected.Items.Remove(lstGroupsZonesSelected.SelectedItem)
@@ -615,7 +615,7 @@ Public Class frmGroups
             If Me.lstGroupsHolidaysSelected.SelectedIndex > -1 Then
                 Dim gs As ItemWithIDAndBaseData = Me.lstGroupsHolidaysSelected.SelectedItem
                 grp = DirectCast(m_lstGroupHolidaysSelected.Find(Function(ByVal gHoliday As BaseData)
-                                                                     Return gHoliday.ID = gs.ID
+                                                                     Return If(gs.ID = -1, gHoliday Is gs.Data, gHoliday.ID = gs.ID)
                                                                  End Function), GroupHolidayData)
                 Me.lstGroupsHolidaysSelected.Items.Remove(gs)
                 m_lstGroupHolidaysSelected.Remove(grp)
@@ -657,9 +657,9 @@ Public Class frmGroups
         Try
             For Each zone As ItemWithIDAndBaseData In Me.lstGroupsZonesSelected.Items
                 Dim grp As GroupZoneData = DirectCast(m_lstGroupZonesSelected.Find(Function(ByVal gZone As BaseData)
-                                                                                       Return gZone.ID = zone.ID
+                                                                                       Return If(zone.ID = -1, gZone Is zone.Data, gZone.ID = zone.ID)
                                                                                    End Function), GroupZoneData)
-                Me.lstGroupsZonesNotSelected.Items.Add(New ListItemWithID(zone.Name, -1))
+                Me.lstGroupsZonesNotSelected.Items.Add(New ListItemWithID(zone.Name, grp.zone_id))
                 m_lstGroupZonesSelected.Remove(grp)
                 m_lstGroupDependencies.Remove(grp)
                 DependenciesRemoved.Add(grp)
