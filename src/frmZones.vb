@@ -34,7 +34,7 @@ Public Class frmZones
         Dim ok = True
 
         Try
-            Call GetAllZones(opContext)
+            Await GetAllZones(opContext)
 
             ' A Nothing result counts as a failure, but sErr stays empty because no exception was
             ' raised.
@@ -52,7 +52,7 @@ Public Class frmZones
 
     End Function
 
-    Public Async Sub GetAllZones(opContext As XPressEntry.OperationContextCollection)
+    Public Async Function GetAllZones(opContext As XPressEntry.OperationContextCollection) As Task
         'This needs to be in a context because we are starting to have stale data being uploaded from the db.
         'Need to make sure the data gets pulled fresh from teh DB when we get all zones.
 
@@ -60,7 +60,7 @@ Public Class frmZones
 
         ' Passing Nothing means no zone is left out of the parent list.
         populateParentZone(Nothing)
-    End Sub
+    End Function
 
     Sub populateParentZone(zd As ZoneData)
         cboParentZone.Items.Clear()
@@ -97,6 +97,7 @@ Public Class frmZones
         If m_lstDoors IsNot Nothing Then
             m_lstDoors.Clear()
         End If
+        dgvZoneDoors.Rows.Clear()
 
         populateParentZone(Nothing)
     End Sub
