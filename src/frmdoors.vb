@@ -25,8 +25,8 @@ Public Class frmDoors
 
     Public Overrides Sub ClearFields()
 
-        ' m_ID of -1 marks a new record. The fresh data objects drop any badge left from a
-        ' previous record.
+        ' m_ID of -1 marks a new record. No badge is loaded (Nothing, "no original tag") and the
+        ' fresh door object drops any badge left from a previous record.
         m_ID = -1
         txtDoorName.Text = ""
         txtDoorTagNo.Text = ""
@@ -38,7 +38,7 @@ Public Class frmDoors
         txtDoorGPSCoordinates.Text = ""
         nudDoorGPSRadius.Value = 0
         txtExternalData2.Text = ""
-        m_badgedata = New BadgeData()
+        m_badgedata = Nothing
         m_doorData = New DoorData()
 
     End Sub
@@ -319,6 +319,7 @@ Public Class frmDoors
 
         'Verify that the tag number is not retangled with a badge.
         sCriteria = ""
+        Me.m_lstDoorDependencies.Clear()
 
         Try
             Dim strTagUpper As String = txtDoorTagNo.Text.Trim.ToUpper()
@@ -354,7 +355,7 @@ Public Class frmDoors
                             'We can flag the door as assigned this tag or add it to the dependency list,
                             'if this tag is not yet assigned to a user or a door.
                             m_doorData.badge_id = lstBD(0).id
-                            Me.DependenciesRemoved.Add(m_badgedata)
+                            If m_badgedata IsNot Nothing Then Me.DependenciesRemoved.Add(m_badgedata)
                         Else
                             sErr = Me.GetLocalizedResource("frmMain_7957_This_door_tag_number_is_already_in_use_as_a_badge")
                             SetFocusToTextBox(txtDoorTagNo)
