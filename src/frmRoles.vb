@@ -27,6 +27,7 @@ Public Class frmRoles
         ' -1 marks the form as holding a new record.
         m_ID = -1
         m_roleData = New RoleData
+        m_bRoleWasNonAdmin = True
 
         txtRoleName.Text = ""
         chkIsDefault.Checked = False
@@ -215,6 +216,7 @@ Public Class frmRoles
             'set chkRoleCanViewRecords to true and disable it
             chkRoleCanViewRecords.Checked = True
             chkRoleCanViewRecords.Enabled = False
+            RoleChecked(chkRoleCanViewRecords)
 
             'if we're in the operator role then we should be forced to set badge status
             chkRoleCanSetBadgeStatus.Enabled = False
@@ -222,7 +224,6 @@ Public Class frmRoles
             chkRoleCanPrint.Enabled = False
             chkRoleCanPrint.Checked = True
 
-            RoleChecked(chkRoleCanViewRecords)
             Exit Sub
         End If
 
@@ -310,11 +311,11 @@ Public Class frmRoles
             Dim maximumSize As Single = 17
             If e.Delta > 0 Then
                 If controlFontSize < maximumSize Then
-                    Me.Font = New System.Drawing.Font(Font.FontFamily.ToString, controlFontSize + 2, Font.Style)
+                    Me.Font = New System.Drawing.Font(Font.FontFamily.Name, controlFontSize + 2, Font.Style)
                 End If
             Else
                 If controlFontSize > minimumSize Then
-                    Me.Font = New System.Drawing.Font(Font.FontFamily.ToString, controlFontSize - 2, Font.Style)
+                    Me.Font = New System.Drawing.Font(Font.FontFamily.Name, controlFontSize - 2, Font.Style)
                 End If
             End If
         End If

@@ -30,6 +30,7 @@ Public Class frmUserProfiles
         chkProfileCanLogin.Enabled = True
         chkProfileHandheldAdmin.Checked = False
         chkProfileHandheldAdmin.Enabled = True
+        chkIsDefault.Checked = False
 
         bClearingFields = False
     End Sub
@@ -153,11 +154,11 @@ Public Class frmUserProfiles
             ' 16.25, then 18.25, because 16.25 is still under 17; scrolling down stops at 8.25.
             If e.Delta > 0 Then
                 If FontSize < MaxSize Then
-                    Me.Font = New Drawing.Font(Me.Font.FontFamily.ToString, FontSize + StepSize, Me.Font.Style)
+                    Me.Font = New Drawing.Font(Me.Font.FontFamily.Name, FontSize + StepSize, Me.Font.Style)
                 End If
             Else
                 If FontSize > MinSize Then
-                    Me.Font = New Drawing.Font(Me.Font.FontFamily.ToString, FontSize - StepSize, Me.Font.Style)
+                    Me.Font = New Drawing.Font(Me.Font.FontFamily.Name, FontSize - StepSize, Me.Font.Style)
                 End If
             End If
         End If
