@@ -33,6 +33,14 @@ Partial Public Class frmPreRegistration
     End Sub
 
     Public Overrides Async Function LoadFormData(ByVal opContext As OperationContextCollection) As Task(Of ErrorResult)
+        ' The sponsors offered are the hosts: the users flagged is_host.
+        Dim lstHosts As List(Of BaseData) = Await GetListAsync(ApplicationDataTypes.USERS, " deleted_at IS NULL AND is_host = 1 ", " last_name ASC, first_name ASC", opContext.CreateOperationId)
+        cboPreSponsor.Items.Clear()
+        If lstHosts IsNot Nothing Then
+            For Each host As UserData In lstHosts
+                cboPreSponsor.Items.Add(New ItemWithID(host.first_name & " " & host.last_name, host.id))
+            Next
+        End If
         ' Pairs the last-name box with its label in the list of controls to validate.
         m_lstControlsToValidate.Add(New KeyValuePair(Of Control, Control)(txtPreLast, lblLastName))
 
