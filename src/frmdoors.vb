@@ -355,7 +355,7 @@ Public Class frmDoors
                             'We can flag the door as assigned this tag or add it to the dependency list,
                             'if this tag is not yet assigned to a user or a door.
                             m_doorData.badge_id = lstBD(0).id
-                            If m_badgedata IsNot Nothing Then Me.DependenciesRemoved.Add(m_badgedata)
+                            Me.DependenciesRemoved.Add(m_badgedata)
                         Else
                             sErr = Me.GetLocalizedResource("frmMain_7957_This_door_tag_number_is_already_in_use_as_a_badge")
                             SetFocusToTextBox(txtDoorTagNo)
