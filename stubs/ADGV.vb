@@ -81,7 +81,7 @@ Namespace Zuby.ADGV
 
         Private ReadOnly m_lblSearch As New ToolStripLabel("Search:")
         Private ReadOnly m_cboColumns As New ToolStripComboBox() With {.DropDownStyle = ComboBoxStyle.DropDownList}
-        Private ReadOnly m_txtSearch As New ToolStripTextBox()
+        Private ReadOnly m_txtSearch As New ToolStripTextBox() With {.AutoSize = False, .Width = 200}
         Private ReadOnly m_columns As New List(Of DataGridViewColumn)
 
         Public Event Search(sender As Object, e As AdvancedDataGridViewSearchToolBarSearchEventArgs)
