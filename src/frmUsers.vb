@@ -940,7 +940,7 @@ Partial Public Class frmUsers
             Dim tskUserProfiles As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.UserProfiles, "", opContext.CreateOperationId)
             Dim tskBadgeTypes As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.BadgeTypes, "", opContext.CreateOperationId)
             ' Holds only groups that are not deleted and are flagged as default.
-            Dim tskGrpDefault As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.Groups, " deleted_at IS NULL AND is_default = 1", "", opContext.CreateOperationId)
+            Dim tskGrpDefault As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.Groups, " WHERE deleted_at IS NULL AND is_default = 1", "", opContext.CreateOperationId)
             Dim tskClientSettings As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.ClientSettings, "", opContext.CreateOperationId)
             Dim tskCompanies As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.Companies, "", opContext.CreateOperationId)
             Dim tskWatchLists As Task(Of List(Of BaseData)) = GetListAsync(ApplicationDataTypes.WatchLists, "", opContext.CreateOperationId)
