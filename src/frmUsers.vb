@@ -626,13 +626,13 @@ Partial Public Class frmUsers
             End If
 
             ' A record with deleted_at set keeps its profile locked.
-            cboUserProfiles.Enabled = m_SelectedUserData.deleted_at Is Nothing
+            cboUserProfiles.Enabled = String.IsNullOrEmpty(m_SelectedUserData.deleted_at)
 
             If LoggedInUser.CanEdit = False Then
                 m_parentForm.DisableTabControls(m_parentForm.tcCrud.SelectedTab)
                 m_parentForm.btnAddNew.Enabled = False
             Else
-                If m_SelectedUserData.deleted_at Is Nothing Then
+                If String.IsNullOrEmpty(m_SelectedUserData.deleted_at) Then
                     ' And binds tighter than OrElse, so the tabs are enabled when the record has
                     ' no external_id, or when it has one and editing external data is allowed.
                     If Not String.IsNullOrEmpty(m_SelectedUserData.external_id) AndAlso m_Settings.BAllowEditingExternalData OrElse String.IsNullOrEmpty(m_SelectedUserData.external_id) Then

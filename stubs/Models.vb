@@ -4,7 +4,7 @@ Namespace Ralvaria.Models
 
     Public Class BaseData
         Public Property id As Integer = -1
-        Public Property deleted_at As Date?
+        Public Property deleted_at As String
         Public Property lstDependencies As New List(Of BaseDataDependency)
         Public Property external_id As String
 

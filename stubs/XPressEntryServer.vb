@@ -222,7 +222,7 @@ Namespace XPressEntry
                 sErr = ex.Message
                 Return False
             End Try
-            bd.deleted_at = dWhen
+            bd.deleted_at = If(dWhen.HasValue, CStr(ToDb(dWhen.Value)), Nothing)
             RaiseChanged(bd)
             Return True
         End Function
