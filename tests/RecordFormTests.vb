@@ -324,6 +324,11 @@ Public Class RecordFormTests
                           Dim p As PreRegistrationData = k.Rows(Of PreRegistrationData)().Single()
                           Assert.Equal(("Val", "Vee", "val@example.com", ann.id), (p.visitor_first_name, p.visitor_last_name, p.visitor_email, p.sponsor_id))
                           Assert.Equal("Ann Lee", frm.cboPreSponsor.Text)
+                          ' The list's filter finds it by its sponsor's name.
+                          k.Ed.txtFilter.Text = "ann l"
+                          Assert.Equal(1, k.Ed.lstRecords.Items.Count)
+                          k.Ed.txtFilter.Text = "bob"
+                          Assert.Equal(0, k.Ed.lstRecords.Items.Count)
                       End Sub)
     End Sub
 
