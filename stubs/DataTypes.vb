@@ -99,13 +99,6 @@ Namespace Ralvaria.Models
             Throw New ArgumentException("Unknown data type " & t.ToString())
         End Function
 
-        Public Function GetApplicationDataTypeFromType(tp As Type) As ApplicationDataTypes
-            For Each kv In m_types
-                If kv.Value Is tp Then Return kv.Key
-            Next
-            Throw New ArgumentException("Unknown data class " & tp.Name)
-        End Function
-
     End Module
 
 End Namespace

@@ -23,14 +23,6 @@ Namespace Ralvaria.Utilities
             Return dDefault
         End Function
 
-        Public Function NullToBoolean(o As Object, Optional bDefault As Boolean = False) As Boolean
-            If o Is Nothing OrElse IsDBNull(o) Then Return bDefault
-            Try
-                Return CBool(o)
-            Catch ex As Exception
-                Return bDefault
-            End Try
-        End Function
 
         Public Function GetExceptionText(ex As Exception) As String
             If ex Is Nothing Then Return ""

@@ -1,7 +1,6 @@
 ' Stand-in for the outside client library of the access-control server (namespace XPressEntry):
 ' the API contract the forms call, the result and settings types, the operation context and
 ' the client helpers. The server itself is replaced by XPressEntryServer over a SQLite file.
-Imports System.Threading
 Imports Ralvaria.Models
 
 Namespace XPressEntry
@@ -41,17 +40,9 @@ Namespace XPressEntry
         End Sub
     End Class
 
-    ''' <summary>The operations one load starts; each gets its own id, and all can be cancelled.</summary>
+    ''' <summary>The operations one load starts; each gets its own id.</summary>
     Public Class OperationContextCollection
         Private ReadOnly m_ids As New List(Of Guid)
-        Private ReadOnly m_cts As New CancellationTokenSource()
-
-        Public ReadOnly Property Token As CancellationToken
-            Get
-                Return m_cts.Token
-            End Get
-        End Property
-
         Public Function CreateOperationId() As Guid
             Dim g As Guid = Guid.NewGuid()
             SyncLock m_ids

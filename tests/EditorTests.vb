@@ -81,7 +81,7 @@ Friend NotInheritable Class EditorKit
     ''' <summary>The records of a type as the data file holds them, in id order.</summary>
     Public Function Rows(Of TData As BaseData)(Optional sWhere As String = " deleted_at IS NULL ") As List(Of TData)
         Dim sErr As String = ""
-        Dim lst As List(Of BaseData) = Server.FindDataObjects(GetApplicationDataTypeFromType(GetType(TData)), sWhere, -1, -1, "id", sErr, "")
+        Dim lst As List(Of BaseData) = Server.FindDataObjects([Enum].GetValues(GetType(ApplicationDataTypes)).Cast(Of ApplicationDataTypes)().First(Function(t) GetTypeFromApplicationDataType(t) Is GetType(TData)), sWhere, -1, -1, "id", sErr, "")
         Assert.True(lst IsNot Nothing, sErr)
         Return lst.Cast(Of TData).ToList()
     End Function
