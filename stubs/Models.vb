@@ -35,15 +35,12 @@ Namespace Ralvaria.Models
         Other = 3
     End Enum
 
-    ''' <summary>A badge data field setting as "name|type": its caption and its value type.</summary>
+    ''' <summary>A badge data field setting as "name|type": its caption comes first.</summary>
     Public Class UDFWithType
         Public Property sName As String = ""
-        Public Property sType As String = ""
 
         Public Sub New(sSetting As String)
-            Dim parts As String() = If(sSetting, "").Split("|"c)
-            sName = parts(0)
-            If parts.Length > 1 Then sType = parts(1)
+            sName = If(sSetting, "").Split("|"c)(0)
         End Sub
     End Class
 
