@@ -267,6 +267,8 @@ Public Class frmAlarms
         Else
             Try
                 If (_dataTable Is Nothing OrElse _dataTable.Columns.Count < 1) Then
+                    ' With no alarms shown yet the grid has no columns to take the rows, so it is read again.
+                    RefreshAlarms(False)
                     Return
                 End If
 

@@ -236,6 +236,14 @@ Public Class AlarmsTests
         Assert.Equal({False, False, True}, frm.adgvAlarms.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CBool(r.Cells("Acknowledged").Value)))
     End Sub
 
+    <Fact>
+    Public Sub ShowsAlarmsPushedIntoAWindowThatOpenedEmpty()
+        Open(0)
+        Sql(m_sFile, "INSERT INTO alarms (timestamp, source, source_type, description) VALUES ('2023-07-02 00:00:00', 'Gate', 4, 'First')")
+        m_server.CheckForNewAlarms()
+        Assert.Equal({"First"}, Cells("Description"))
+    End Sub
+
 End Class
 
 ''' <summary>What the window tests share: data files, plain SQL on them, and the protected event raisers.</summary>
