@@ -48,7 +48,7 @@ Public Class DialogTests
 
     <Fact>
     Public Sub TickedBadgesAreRestoredThroughTheCallersFunction()
-        Dim sFile As String = Path.Combine(Path.GetTempPath(), "badges-" & Guid.NewGuid().ToString("N") & ".db")
+        Dim sFile As String = NewDataFile()
         Dim server As New XPressEntry.XPressEntryServer(sFile)
         Dim sErr As String = ""
         Dim bt As New Ralvaria.Models.BadgeTypeData With {.name = "Tag", .badges_contain_battery = True}

@@ -7,18 +7,9 @@ Imports XPressEntry
 Public Class ServerStandInTests
     Implements IDisposable
 
-    Private ReadOnly m_sFile As String = Path.Combine(Path.GetTempPath(), "standin-" & Guid.NewGuid().ToString("N") & ".db")
+    Private ReadOnly m_sFile As String = NewDataFile()
     Private ReadOnly m_server As New XPressEntryServer(m_sFile)
     Private m_sErr As String = ""
-
-    ''' <summary>Runs plain SQL on the data file, as a hand with the sqlite3 tool would.</summary>
-    Private Sub Sql(sText As String)
-        Using cn As New SqliteConnection("Data Source=" & m_sFile), cmd = cn.CreateCommand()
-            cn.Open()
-            cmd.CommandText = sText
-            cmd.ExecuteNonQuery()
-        End Using
-    End Sub
 
     Private Function Find(t As ApplicationDataTypes, sWhere As String, Optional sOrderBy As String = "") As List(Of BaseData)
         Return m_server.FindDataObjects(t, sWhere, -1, -1, sOrderBy, m_sErr, "")
@@ -31,7 +22,7 @@ Public Class ServerStandInTests
 
     <Fact>
     Public Sub RowsPutInByHandMapByNameWithNullsDatesAndBooleans()
-        Sql("INSERT INTO holidays (id, name, description, start_date, end_date, repeat_yearly) VALUES (3, 'New Year', NULL, '2024-12-31', '2025-01-01 12:30:00', 1);" &
+        Sql(m_sFile, "INSERT INTO holidays (id, name, description, start_date, end_date, repeat_yearly) VALUES (3, 'New Year', NULL, '2024-12-31', '2025-01-01 12:30:00', 1);" &
             "INSERT INTO badges (id, badge_no, user_id, activation_date, pin_exempt) VALUES (5, 'B5', NULL, NULL, 0);" &
             "INSERT INTO readers (id, name, guid, notify_offline, connected) VALUES (8, 'R8', 'g8', 1, 1), (9, 'R9', 'g9', 0, 0);" &
             "INSERT INTO reader_statuses (reader_id, last_synced_at, battery_level) VALUES (8, '2024-05-06 07:08:09', 55);" &
@@ -86,7 +77,7 @@ Public Class ServerStandInTests
 
     <Fact>
     Public Sub SqlServerSpellingsAreRewrittenAndALeadingWhereKept()
-        Sql("INSERT INTO groups (name, is_default) VALUES ('A', 1), ('B', 0);" &
+        Sql(m_sFile, "INSERT INTO groups (name, is_default) VALUES ('A', 1), ('B', 0);" &
             "INSERT INTO users (id, first_name, last_name) VALUES (1, 'Ann', 'Lee');" &
             "INSERT INTO badges (badge_no, facility_code, user_id) VALUES ('9', NULL, 1), ('9', '12', 1);")
         Assert.Equal("A", Find(ApplicationDataTypes.GROUP, " WHERE deleted_at IS NULL AND is_default = 1").Cast(Of GroupData).Single().name)
@@ -112,7 +103,7 @@ Public Class ServerStandInTests
     <Fact>
     Public Sub AlarmsCountAndAcknowledgeForTheSignedInLogin()
         LoggedInUser.SignIn(7, 1, True, True, True)
-        Sql("INSERT INTO alarms (id, timestamp, source, source_type, description, acknowledged_by) VALUES " &
+        Sql(m_sFile, "INSERT INTO alarms (id, timestamp, source, source_type, description, acknowledged_by) VALUES " &
             "(1, '2024-01-01 10:00:00', 'Gate', 4, 'Panic at gate', ':3:'), (2, '2024-01-02 10:00:00', 'Door', 6, 'Low battery', NULL)," &
             "(3, '2024-01-03 10:00:00', 'Door', 0, 'Unknown tag', ':7:');")
         Assert.Equal(2, m_server.GetAlarmsCount(False, "", m_sErr))

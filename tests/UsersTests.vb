@@ -24,7 +24,7 @@ Public Class UsersTests
         End Property
     End Class
 
-    Private ReadOnly m_sFile As String = Path.Combine(Path.GetTempPath(), "users-" & Guid.NewGuid().ToString("N") & ".db")
+    Private ReadOnly m_sFile As String = NewDataFile()
     Private ReadOnly m_server As New XPressEntryServer(m_sFile)
     Private ReadOnly m_settings As New cSettingsVariables()
     Private ReadOnly m_appSettings As New TestSettings()
@@ -34,7 +34,7 @@ Public Class UsersTests
 
     Public Sub New()
         LoggedInUser.SignIn(1, 1, True, True, True)
-        Sql("INSERT INTO groups (id, name, is_default, deleted_at) VALUES (1, 'Staff', 1, NULL), (2, 'Night', 0, NULL), (3, 'Old', 0, '2024-01-01');" &
+        Sql(m_sFile, "INSERT INTO groups (id, name, is_default, deleted_at) VALUES (1, 'Staff', 1, NULL), (2, 'Night', 0, NULL), (3, 'Old', 0, '2024-01-01');" &
             "INSERT INTO timezones (id, name) VALUES (1, 'Day'), (2, 'Late');" &
             "INSERT INTO zones (id, name) VALUES (1, 'Lobby'), (2, 'Lab');" &
             "INSERT INTO vehicle_types (id, name) VALUES (1, 'Car'), (2, 'Van');" &
@@ -50,14 +50,6 @@ Public Class UsersTests
         If m_ed IsNot Nothing Then m_ed.Dispose()
         SqliteConnection.ClearAllPools()
         File.Delete(m_sFile)
-    End Sub
-
-    Private Sub Sql(sText As String)
-        Using cn As New SqliteConnection("Data Source=" & m_sFile), cmd = cn.CreateCommand()
-            cn.Open()
-            cmd.CommandText = sText
-            cmd.ExecuteNonQuery()
-        End Using
     End Sub
 
     ''' <summary>The rows of a query on the data file, each as its values joined by "|".</summary>
@@ -197,7 +189,7 @@ Public Class UsersTests
 
     <Fact>
     Public Sub EditShowsAndSavesEveryField()
-        Sql("UPDATE users SET mi = 'Q', email = 'ann@x', telephone = '111', telephone_cell = '222', address_line_1 = '1 Main', address_line_2 = 'Apt 2'," &
+        Sql(m_sFile, "UPDATE users SET mi = 'Q', email = 'ann@x', telephone = '111', telephone_cell = '222', address_line_1 = '1 Main', address_line_2 = 'Apt 2'," &
             " address_city = 'Town', state = 'ST', address_zip = '12345', job_title = 'Chemist', company_id = 1, gender = 2, user_profile_id = 1," &
             " watch_list_id = 1, start_date = '2024-03-01 08:00:00', end_date = '2030-06-30 17:00:00', is_visitor = 1, is_host = 0, host_id = 4," &
             " current_zone_id = 2, last_seen_reader_id = 9, last_form_field_response = '2024-05-05 10:00:00' WHERE id = 3;" &
@@ -276,7 +268,7 @@ Public Class UsersTests
 
     <Fact>
     Public Sub BadgesAreListedAddedWhenFreeAndSentToTheReaders()
-        Sql("INSERT INTO badges (id, badge_no, facility_code, user_id, badge_type_id) VALUES (1, 'B1', '1', 3, 1), (2, 'B9', '1', 4, -1);")
+        Sql(m_sFile, "INSERT INTO badges (id, badge_no, facility_code, user_id, badge_type_id) VALUES (1, 'B1', '1', 3, 1), (2, 'B9', '1', 4, -1);")
         Open()
         m_ed.SelectRecord(3)
         Assert.Equal({"B1|1|Prox"}, Grid(m_frm.dgvBadges))
@@ -323,7 +315,7 @@ Public Class UsersTests
 
     <Fact>
     Public Sub UserDefinedFieldValuesAreShownAndSaved()
-        Sql("INSERT INTO users_udfs (id, user_id, udf_id, value) VALUES (5, 3, 1, 'M');")
+        Sql(m_sFile, "INSERT INTO users_udfs (id, user_id, udf_id, value) VALUES (5, 3, 1, 'M');")
         Open()
         Assert.Equal({"Shirt|", "Parking|"}, Grid(m_frm.dgvUserUDFs))
         m_ed.SelectRecord(3)
@@ -375,7 +367,7 @@ Public Class UsersTests
 
     <Fact>
     Public Sub AddingWhatTheUserAlreadyHasAddsOnlyTheRest()
-        Sql("INSERT INTO groups_users (group_id, user_id) VALUES (1, 3); INSERT INTO users_zones (user_id, zone_id, timezone_id) VALUES (3, 1, 1);" &
+        Sql(m_sFile, "INSERT INTO groups_users (group_id, user_id) VALUES (1, 3); INSERT INTO users_zones (user_id, zone_id, timezone_id) VALUES (3, 1, 1);" &
             "INSERT INTO timezones_users (user_id, timezone_id) VALUES (3, 1); INSERT INTO vehicle_types_users (user_id, vehicle_type_id) VALUES (3, 1);")
         Open()
         m_ed.SelectRecord(3)
@@ -404,7 +396,7 @@ Public Class UsersTests
 
     <Fact>
     Public Sub ANewUsersBadgeNumbersAreFreeUnlessHeldOrAlreadyAdded()
-        Sql("INSERT INTO users (id, first_name, last_name, deleted_at) VALUES (5, 'Gone', 'Away', '2024-01-01');" &
+        Sql(m_sFile, "INSERT INTO users (id, first_name, last_name, deleted_at) VALUES (5, 'Gone', 'Away', '2024-01-01');" &
             "INSERT INTO badges (badge_no, facility_code, user_id, deleted_at) VALUES ('D1', '1', 5, NULL), ('X1', '1', 4, '2024-01-01'), ('B9', '1', 4, NULL);")
         Open()
         AddBadge(" ", 1)
