@@ -1215,44 +1215,41 @@ Partial Public Class frmUsers
     End Function
 
     ''' <summary>
-    ''' Shows the user's zones as "Zone (Timezone)", or the zone alone when it has no timezone. Each
-    ''' row carries its UserZoneData, as the add handler's rows do.
+    ''' Shows the user's zones as "Zone (Timezone)", or the zone alone when it has no timezone.
     ''' </summary>
     Private Sub fillZoneUsersSelected()
-        lstUsersZonesSelected.Items.Clear()
-
-        For Each oZoneUser As UserZoneData In m_lstZonesUsers
-            Dim sName As String = GetNameFromList(m_lstZones, oZoneUser.zone_id)
-
-            If oZoneUser.timezone_id > 0 Then
-                sName += " (" & GetNameFromList(m_lstTimezones, oZoneUser.timezone_id) & ")"
-            End If
-
-            lstUsersZonesSelected.Items.Add(New ItemWithIDAndBaseData(sName, CStr(oZoneUser.id), oZoneUser))
-        Next
+        FillAssignedList(lstUsersZonesSelected, m_lstZonesUsers,
+                         Function(x)
+                             Dim oZoneUser As UserZoneData = CType(x, UserZoneData)
+                             Dim sName As String = GetNameFromList(m_lstZones, oZoneUser.zone_id)
+                             If oZoneUser.timezone_id > 0 Then
+                                 sName += " (" & GetNameFromList(m_lstTimezones, oZoneUser.timezone_id) & ")"
+                             End If
+                             Return sName
+                         End Function)
     End Sub
 
     Private Sub fillTimezoneUsersSelected(bd As BaseData)
-        lstUserTimezonesSelected.Items.Clear()
-
-        For Each oTimezoneUser As TimezonesUserData In m_lstTimezoneUsers
-            lstUserTimezonesSelected.Items.Add(New ItemWithIDAndBaseData(GetNameFromList(m_lstTimezones, oTimezoneUser.timezone_id), CStr(oTimezoneUser.id), oTimezoneUser))
-        Next
+        FillAssignedList(lstUserTimezonesSelected, m_lstTimezoneUsers, Function(x) GetNameFromList(m_lstTimezones, CType(x, TimezonesUserData).timezone_id))
     End Sub
 
     Private Sub fillGroupUsersSelected(bd As BaseData)
-        lstGroupsUsersSelected.Items.Clear()
-
-        For Each oGroupUser As GroupUserData In m_lstGroupUsers
-            lstGroupsUsersSelected.Items.Add(New ItemWithIDAndBaseData(GetNameFromList(m_lstGroups, oGroupUser.group_id), CStr(oGroupUser.id), oGroupUser))
-        Next
+        FillAssignedList(lstGroupsUsersSelected, m_lstGroupUsers, Function(x) GetNameFromList(m_lstGroups, CType(x, GroupUserData).group_id))
     End Sub
 
     Private Sub fillVehicleTypesSelected(bd As BaseData)
-        lstUserVehicleTypesSelected.Items.Clear()
+        FillAssignedList(lstUserVehicleTypesSelected, m_lstVehicleTypesUsers, Function(x) GetNameFromList(m_lstVehicleTypes, CType(x, UserVehicleTypeData).vehicle_type_id))
+    End Sub
 
-        For Each oVehicleTypeUser As UserVehicleTypeData In m_lstVehicleTypesUsers
-            lstUserVehicleTypesSelected.Items.Add(New ItemWithIDAndBaseData(GetNameFromList(m_lstVehicleTypes, oVehicleTypeUser.vehicle_type_id), CStr(oVehicleTypeUser.id), oVehicleTypeUser))
+    ''' <summary>
+    ''' Lists the user's entries by the given name; each row carries its entry, as the add handlers'
+    ''' rows do.
+    ''' </summary>
+    Private Sub FillAssignedList(lst As ListBox, lstEntries As List(Of BaseData), sNameOf As Func(Of BaseData, String))
+        lst.Items.Clear()
+
+        For Each oEntry As BaseData In lstEntries
+            lst.Items.Add(New ItemWithIDAndBaseData(sNameOf(oEntry), CStr(oEntry.id), oEntry))
         Next
     End Sub
 
@@ -1342,9 +1339,7 @@ Partial Public Class frmUsers
     ''' Leaves a snapshot in progress without taking a picture.
     ''' </summary>
     Private Sub CancelSnap()
-        If pnlImageCapture.Visible OrElse m_videoSource IsNot Nothing Then
-            CaptureImageDestroy()
-        End If
+        CaptureImageDestroy()
     End Sub
 
     ''' <summary>
