@@ -9,7 +9,6 @@ Namespace Zuby.ADGV
         Inherits DataGridView
 
         Private m_sFilter As String = ""
-        Private ReadOnly m_disabled As New List(Of DataGridViewColumn)
 
         Public Event FilterStringChanged As EventHandler
 
@@ -53,9 +52,7 @@ Namespace Zuby.ADGV
         End Sub
 
         Public Sub DisableFilterAndSort(col As DataGridViewColumn)
-            If col Is Nothing Then Return
-            col.SortMode = DataGridViewColumnSortMode.NotSortable
-            If Not m_disabled.Contains(col) Then m_disabled.Add(col)
+            If col IsNot Nothing Then col.SortMode = DataGridViewColumnSortMode.NotSortable
         End Sub
 
         Public Sub CleanFilterAndSort()
