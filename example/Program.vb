@@ -13,8 +13,10 @@ Public Module Program
     Public Sub Main(args As String())
         Dim sDataFile As String = If(args.Length > 0, args(0), "example.db")
         Dim server As New XPressEntryServer(sDataFile)
-        ' The login signed in: login id 1, an admin, unless a second argument names another id.
-        LoggedInUser.SignIn(If(args.Length > 1, CInt(args(1)), 1), If(args.Length > 1, CInt(args(1)), 1), True, True, True)
+        ' The login signed in: login id 1, an admin, unless a second argument names another id; a third
+        ' names its user id (by default the login id).
+        Dim iLoginID As Integer = If(args.Length > 1, CInt(args(1)), 1)
+        LoggedInUser.SignIn(iLoginID, If(args.Length > 2, CInt(args(2)), iLoginID), True, True, True)
         Application.EnableVisualStyles()
         Application.Run(New MainWindow(server))
     End Sub

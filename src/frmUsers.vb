@@ -102,11 +102,11 @@ Partial Public Class frmUsers
     Dim m_recFP1OriginalRect As System.Drawing.Rectangle = New System.Drawing.Rectangle()
 
     ''' <summary>
-    ''' Refuses deletion when the record's id matches the logged-in account's LoginID. sErr is set
+    ''' Refuses deletion when the record is the logged-in account's own user (its UserID). sErr is set
     ''' only on refusal; every other record passes this check.
     ''' </summary>
     Public Overrides Function VerifyRecordDeletable(bd As BaseData, ByRef sErr As String) As Boolean
-        If bd.id = LoggedInUser.LoginID Then
+        If bd.id = LoggedInUser.UserID Then
             sErr = "User account cannot be deleted by the logged in account"
             Return False
         End If
@@ -731,6 +731,10 @@ Partial Public Class frmUsers
     ''' Adds each selected group the user does not already have. The same GroupUserData object goes
     ''' into both the selected list box and m_lstGroupUsers, so the two stay paired.
     ''' </summary>
+    Private Sub btnViewEmpHistory_Click(sender As Object, e As EventArgs) Handles btnViewEmpHistory.Click
+        RaiseEvent ViewUserHistory(m_SelectedUserData.id)
+    End Sub
+
     Private Sub btnGroupsUsersAdd_Click(sender As Object, e As EventArgs) Handles btnGroupsUsersAdd.Click
         Try
             ' SelectedIndex is -1 when nothing is selected. Then nothing is added and the record

@@ -328,7 +328,7 @@ Public Class UsersTests
 
     <Fact>
     Public Sub DeletingTheSignedInLoginsOwnUserIsRefused()
-        LoggedInUser.SignIn(3, 3, True, True, True)
+        LoggedInUser.SignIn(4, 3, True, True, True)
         Open()
         m_ed.SelectRecord(3)
         Assert.False(m_ed.DeleteOrRestoreRecord())
@@ -337,6 +337,18 @@ Public Class UsersTests
         m_ed.SelectRecord(4)
         Assert.True(m_ed.DeleteOrRestoreRecord())
         Assert.Equal({"3"}, Rows("SELECT id FROM users WHERE deleted_at IS NULL"))
+    End Sub
+
+    <Fact>
+    Public Sub HistoryAsksTheHostForTheShownUser()
+        Open()
+        Dim lstIDs As New List(Of Integer)
+        AddHandler m_frm.ViewUserHistory, Sub(iUserID) lstIDs.Add(iUserID)
+        m_ed.SelectRecord(4)
+        Click(m_frm.btnViewEmpHistory)
+        m_ed.SelectRecord(3)
+        Click(m_frm.btnViewEmpHistory)
+        Assert.Equal({4, 3}, lstIDs)
     End Sub
 
     <Fact>
