@@ -590,9 +590,8 @@ Public Class frmGroups
                     m_lstGroupZonesSelected.Remove(grp)
                     m_lstGroupDependencies.Remove(grp)
                     DependenciesRemoved.Add(grp)
-                    ' Deselected zones go back to the unassigned list under their displayed name,
-                    ' which includes any timezone suffix.
-                    Me.lstGroupsZonesNotSelected.Items.Add(New ListItemWithID(gs.Name, grp.zone_id))
+                    ' Deselected zones go back to the unassigned list under the zone's own name.
+                    Me.lstGroupsZonesNotSelected.Items.Add(New ListItemWithID(DirectCast(m_lstZones.Find(Function(z) z.id = grp.zone_id), ZoneData).name, grp.zone_id))
                 Next
                 While lstGroupsZonesSelected.SelectedItems.Count > 0
                     lstGroupsZonesSelected.Items.Remove(lstGroupsZonesSelected.SelectedItem)
@@ -659,7 +658,7 @@ Public Class frmGroups
                 Dim grp As GroupZoneData = DirectCast(m_lstGroupZonesSelected.Find(Function(ByVal gZone As BaseData)
                                                                                        Return If(zone.ID = -1, gZone Is zone.Data, gZone.ID = zone.ID)
                                                                                    End Function), GroupZoneData)
-                Me.lstGroupsZonesNotSelected.Items.Add(New ListItemWithID(zone.Name, grp.zone_id))
+                Me.lstGroupsZonesNotSelected.Items.Add(New ListItemWithID(DirectCast(m_lstZones.Find(Function(z) z.id = grp.zone_id), ZoneData).name, grp.zone_id))
                 m_lstGroupZonesSelected.Remove(grp)
                 m_lstGroupDependencies.Remove(grp)
                 DependenciesRemoved.Add(grp)

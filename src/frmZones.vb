@@ -52,6 +52,11 @@ Public Class frmZones
 
     End Function
 
+    Public Overrides Sub PostSave()
+        ' Zones saved in this window are offered as parents and named in the doors grid at once.
+        m_lstZones = GetList(modXPEModelDataTypes.ApplicationDataTypes.Zone, " deleted_at IS NULL ", " name DESC", "")
+    End Sub
+
     Public Async Function GetAllZones(opContext As XPressEntry.OperationContextCollection) As Task
         'This needs to be in a context because we are starting to have stale data being uploaded from the db.
         'Need to make sure the data gets pulled fresh from teh DB when we get all zones.

@@ -97,6 +97,49 @@ Public Class RecordFormTests
     End Sub
 
     <Fact>
+    Public Sub Groups_ARemovedZoneIsOfferedUnderItsOwnName_AndAssignedAgainWithoutATimezoneIsShownAndStoredSo()
+        EditorKit.Run(Sub(k)
+                          k.Add(New ZoneData With {.name = "Lobby"})
+                          k.Add(New TimezoneData With {.name = "Night Shift"})
+                          Dim frm = k.Open(Function(ed) New frmGroups(k.Server, ed, Nothing))
+                          frm.txtGroupName.Text = "Guards"
+                          frm.tabGroupPermissions.SelectedTab = frm.tabGroupsZones
+                          Pick(frm.lstGroupsZonesNotSelected, "Lobby")
+                          Pick(frm.lstGroupsZonesTimezones, "Night Shift")
+                          frm.btnGroupsZonesSelectOne.PerformClick()
+                          Assert.True(k.Ed.SaveRecord())
+                          Pick(frm.lstGroupsZonesSelected, "Lobby (Night Shift)")
+                          frm.btnGroupsZonesDeselectOne.PerformClick()
+                          Assert.Equal({"Lobby"}, Texts(frm.lstGroupsZonesNotSelected.Items))
+                          frm.btnGroupsZonesSelectAll.PerformClick()
+                          Assert.True(k.Ed.SaveRecord())
+                          Assert.Equal({-1}, k.Rows(Of GroupZoneData)().Select(Function(z) z.timezone_id))
+                          Assert.Equal({"Lobby"}, Texts(frm.lstGroupsZonesSelected.Items))
+                          frm.btnGroupsZonesDeselectAll.PerformClick()
+                          Assert.Equal({"Lobby"}, Texts(frm.lstGroupsZonesNotSelected.Items))
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Zones_AZoneSavedInTheOpenWindowIsOfferedAsParent_AndNamedInTheDoorsGrid()
+        EditorKit.Run(Sub(k)
+                          Dim frm = k.Open(Function(ed) New frmZones(k.Server, ed, Nothing))
+                          frm.txtZoneName.Text = "Site"
+                          Assert.True(k.Ed.SaveRecord())
+                          Dim site As ZoneData = k.Rows(Of ZoneData)().Single()
+                          k.Ed.AddNew()
+                          frm.txtZoneName.Text = "Yard"
+                          Pick(frm.cboParentZone, "Site")
+                          Assert.True(k.Ed.SaveRecord())
+                          Dim yard As ZoneData = k.Rows(Of ZoneData)(" name = 'Yard' ").Single()
+                          Assert.Equal(site.id, yard.parent_zone_id)
+                          k.Add(New DoorData With {.name = "Gate", .zone_1_id = site.id, .zone_2_id = yard.id})
+                          Assert.True(k.Ed.SelectRecord(site.id))
+                          Assert.Equal({"Gate", "Site", "Yard"}, frm.dgvZoneDoors.Rows(0).Cells.Cast(Of DataGridViewCell).Take(3).Select(Function(c) Convert.ToString(c.Value)))
+                      End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Zones_StoreFieldsAndParent_NotTheirOwnParent_AndListTheDoorsThatUseThem()
         EditorKit.Run(Sub(k)
                           Dim site = k.Add(New ZoneData With {.name = "Site"})
