@@ -106,6 +106,7 @@ Partial Class frmAlarms
         Me.adgvAlarms.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.adgvAlarms.Dock = System.Windows.Forms.DockStyle.Fill
         Me.adgvAlarms.EditMode = System.Windows.Forms.DataGridViewEditMode.EditProgrammatically
+        Me.adgvAlarms.ReadOnly = True
         Me.adgvAlarms.FilterAndSortEnabled = True
         Me.adgvAlarms.FilterStringChangedInvokeBeforeDatasourceUpdate = True
         Me.adgvAlarms.Location = New System.Drawing.Point(0, 27)

@@ -156,7 +156,6 @@ Public Class frmReaderStatus
         ' A negative battery level is shown blank. 57 is shown as "57%".
         lvi.SubItems(7).Text = If(r.reader_status.battery_level < 0, "", r.reader_status.battery_level & "%")
         If UsingGPSLocations() Then
-            ' Index 8 exists only if the item was added while UsingGPSLocations was True.
             lvi.SubItems(8).Text = cSharedClientHelpers.GetReaderLocationFromReaderID(m_iAPI, r.id)
         End If
         lvi.Tag = r
@@ -187,8 +186,9 @@ Public Class frmReaderStatus
         lvi.SubItems.Add(If(r.reader_status.battery_level < 0, "", r.reader_status.battery_level & "%"))
         If UsingGPSLocations() Then
             sGPSLoc = cSharedClientHelpers.GetReaderLocationFromReaderID(m_iAPI, r.id)
-            lvi.SubItems.Add(sGPSLoc)
         End If
+        ' Every row has its GPS cell, empty while GPS is off, so the designer's GPS column can be sorted.
+        lvi.SubItems.Add(sGPSLoc)
         lvi.Tag = r
         If bConnected Then
             lvi.BackColor = Color.LimeGreen

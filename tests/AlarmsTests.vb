@@ -165,6 +165,21 @@ Public Class AlarmsTests
     End Sub
 
     <Fact>
+    Public Sub PagesStayFullAfterACellAcknowledgementOpenedAnEdit()
+        Dim frm = Open(70)
+        Dim iSize As Integer = frm.adgvAlarms.Rows.Count
+        Dim iAck As Integer = frm.adgvAlarms.Columns("Acknowledged").Index
+        ' Mono's grid opens an edit on the clicked cell whatever the EditMode.
+        frm.adgvAlarms.CurrentCell = frm.adgvAlarms.Rows(0).Cells(iAck)
+        frm.adgvAlarms.BeginEdit(False)
+        Raise(frm.adgvAlarms, "OnCellContentClick", New DataGridViewCellEventArgs(iAck, 0))
+        Assert.Equal(":1:", Sql(m_sFile, "SELECT acknowledged_by FROM alarms WHERE id = 70"))
+        frm.BindingNavigatorMoveNextItem.PerformClick()
+        Assert.Equal(iSize, frm.adgvAlarms.Rows.Count)
+        Assert.Equal("Alarm " & (69 - iSize), Cells("Description")(0))
+    End Sub
+
+    <Fact>
     Public Sub AcknowledgesAllAfterItsQuestion()
         Dim frm = Open(3, "UPDATE alarms SET acknowledged_by = ':2:' WHERE id = 1")
         DialogTests.AnswerMessageBox(DialogResult.No)

@@ -104,6 +104,15 @@ Public Class ReaderStatusTests
     End Sub
 
     <Fact>
+    Public Sub WithGpsOffItsColumnSorts_AndRefreshListsEveryReader()
+        Dim frm = Open()
+        Raise(frm.lstReaderStatuses, "OnColumnClick", New ColumnClickEventArgs(frm.cGPSLocation.Index))
+        frm.btnRefresh.PerformClick()
+        Assert.Equal({"Alpha", "Bravo", "Charlie"}, Names().OrderBy(Function(s) s))
+        Assert.Equal("", Texts("Alpha")(8))
+    End Sub
+
+    <Fact>
     Public Sub EnablesOrDisablesOfflineAlarmsForTheSelectedReaders()
         Dim frm = Open()
         SelectOnly("Alpha", "Bravo")
