@@ -727,14 +727,14 @@ Partial Public Class frmUsers
             End If
         Next
     End Sub
-    ''' <summary>
-    ''' Adds each selected group the user does not already have. The same GroupUserData object goes
-    ''' into both the selected list box and m_lstGroupUsers, so the two stay paired.
-    ''' </summary>
     Private Sub btnViewEmpHistory_Click(sender As Object, e As EventArgs) Handles btnViewEmpHistory.Click
         RaiseEvent ViewUserHistory(m_SelectedUserData.id)
     End Sub
 
+    ''' <summary>
+    ''' Adds each selected group the user does not already have. The same GroupUserData object goes
+    ''' into both the selected list box and m_lstGroupUsers, so the two stay paired.
+    ''' </summary>
     Private Sub btnGroupsUsersAdd_Click(sender As Object, e As EventArgs) Handles btnGroupsUsersAdd.Click
         Try
             ' SelectedIndex is -1 when nothing is selected. Then nothing is added and the record
