@@ -26,6 +26,7 @@ Partial Public Class frmPreRegistration
         m_ID = -1
         m_preRegData = New PreRegistrationData
         ClearDataFields(Me)
+        dtpPreArrivalDate.Value = m_preRegData.arrival_date
     End Sub
 
     Public Overrides Sub SetFocus()
@@ -61,6 +62,8 @@ Partial Public Class frmPreRegistration
             txtPreFirst.Text = m_preRegData.visitor_first_name
             txtPreLast.Text = m_preRegData.visitor_last_name
             txtPreEmail.Text = m_preRegData.visitor_email
+            dtpPreArrivalDate.Value = m_preRegData.arrival_date
+            nudPreDays.Value = m_preRegData.days
             '
             ItemWithID.SetComboEntry(cboPreSponsor, m_preRegData.sponsor_id, False)
             '
@@ -81,6 +84,8 @@ Partial Public Class frmPreRegistration
         m_preRegData.visitor_first_name = txtPreFirst.Text.Trim
         m_preRegData.visitor_last_name = txtPreLast.Text.Trim
         m_preRegData.visitor_email = txtPreEmail.Text.Trim
+        m_preRegData.arrival_date = dtpPreArrivalDate.Value.Date
+        m_preRegData.days = CInt(nudPreDays.Value)
         If cboPreSponsor.SelectedIndex > -1 Then
             m_preRegData.sponsor_id = CInt(ItemWithID.GetComboIDValue(cboPreSponsor, Nothing))
         Else

@@ -192,6 +192,8 @@ Namespace Ralvaria.Models
         Public Property visitor_email As String
         Public Property sponsor_id As Integer = -1
         Public Property sponsor_name As String
+        Public Property arrival_date As Date = Today
+        Public Property days As Integer
     End Class
 
     Public Class VehicleTypeData : Inherits BaseData

@@ -31,7 +31,7 @@ CREATE TABLE IF NOT EXISTS roles (id INTEGER PRIMARY KEY, name TEXT, is_default 
 CREATE TABLE IF NOT EXISTS user_profiles (id INTEGER PRIMARY KEY, name TEXT, is_default INTEGER, can_login_handheld INTEGER,
     is_handheld_admin INTEGER, badge_layout_id INTEGER, deleted_at TEXT);
 CREATE TABLE IF NOT EXISTS pre_registrations (id INTEGER PRIMARY KEY, visitor_first_name TEXT, visitor_last_name TEXT,
-    visitor_email TEXT, sponsor_id INTEGER, sponsor_name TEXT, deleted_at TEXT);
+    visitor_email TEXT, sponsor_id INTEGER, sponsor_name TEXT, arrival_date TEXT, days INTEGER, deleted_at TEXT);
 -- The sponsor's name, as the pre-registration list filters by it, follows the sponsor user.
 CREATE TRIGGER IF NOT EXISTS pre_registrations_sponsor_added AFTER INSERT ON pre_registrations BEGIN
     UPDATE pre_registrations SET sponsor_name = (SELECT first_name || ' ' || last_name FROM users WHERE id = NEW.sponsor_id) WHERE id = NEW.id; END;
