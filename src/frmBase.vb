@@ -97,6 +97,7 @@ Public MustInherit Class frmBase
                                                           operationID, "")
         Catch eX As Exception
             DatabaseLogger.AddToDatabaseLog("Error in GetList " & eX.Message, LOG_TYPE.ERR, LOG_SOURCE.GUI)
+            dTask = Task.FromException(Of List(Of BaseData))(eX)
         End Try
 
         Return dTask
@@ -111,6 +112,7 @@ Public MustInherit Class frmBase
                                                           operationID, "")
         Catch eX As Exception
             DatabaseLogger.AddToDatabaseLog("Error in GetList " & eX.Message, LOG_TYPE.ERR, LOG_SOURCE.GUI)
+            dTask = Task.FromException(Of List(Of BaseData))(eX)
         End Try
 
         Return dTask
@@ -121,7 +123,8 @@ Public MustInherit Class frmBase
         Try
             dList = m_cXPEAPIService.FindDataObjects(t, sFilter, -1, -1, sOrderBy, sErr, "")
         Catch eX As Exception
-            DatabaseLogger.AddToDatabaseLog("Error in GetList " & eX.Message, LOG_TYPE.ERR, LOG_SOURCE.GUI)
+            sErr = eX.Message
+            DatabaseLogger.AddToDatabaseLog("Error in GetList " & sErr, LOG_TYPE.ERR, LOG_SOURCE.GUI)
         End Try
 
         Return dList
@@ -218,6 +221,8 @@ Public MustInherit Class frmBase
         Try
             Dim sFilter As String = " deleted_at IS NULL AND " & sFieldToCheck & " ='" & Replace(sFieldValue, "'", "''") & "' AND id <> " & bd.id
             Dim dups As List(Of BaseData) = GetList(t, sFilter, "", sErr)
+            ' A failed lookup (Nothing, its error in sErr) is no proof that the value is free.
+            If dups Is Nothing Then VerifyDuplicate = False
             If dups IsNot Nothing AndAlso dups.Count > 0 Then
                 For Each dd In dups
                     If dd.id <> bd.id Then

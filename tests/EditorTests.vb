@@ -13,12 +13,14 @@ Friend NotInheritable Class EditorKit
 
     Private ReadOnly m_queue As New BlockingCollection(Of Action)
     Public ReadOnly Server As XPressEntryServer
+    Public ReadOnly DataFile As String
     Public ReadOnly Settings As New cSettingsVariables()
     Public ReadOnly Messages As New List(Of String)
     Public Ed As frmAddEditInfo
 
     Private Sub New(sDataFile As String)
         Server = New XPressEntryServer(sDataFile)
+        DataFile = sDataFile
     End Sub
 
     Public Overrides Sub Post(d As SendOrPostCallback, state As Object)
