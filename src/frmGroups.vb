@@ -241,7 +241,7 @@ Public Class frmGroups
                         Dim tz As TimezoneData = DirectCast(Me.m_lstTimezones.Find(Function(ByVal _tz As BaseData)
                                                                                        Return _tz.id = gReader.timezone_id
                                                                                    End Function), TimezoneData)
-                        sDisplay &= " (" & tz.name & ")"
+                        If tz IsNot Nothing Then sDisplay &= " (" & tz.name & ")"
                     End If
                     ' The row carries the entry's id; the remove handlers match rows back to
                     ' entries by this id, and new rows (id -1) by the entry they carry.
@@ -274,7 +274,7 @@ Public Class frmGroups
                         Dim tz As TimezoneData = DirectCast(Me.m_lstTimezones.Find(Function(ByVal _tz As BaseData)
                                                                                        Return _tz.id = gZone.timezone_id
                                                                                    End Function), TimezoneData)
-                        sDisplay &= " (" & tz.name & ")"
+                        If tz IsNot Nothing Then sDisplay &= " (" & tz.name & ")"
                     End If
                     Me.lstGroupsZonesSelected.Items.Add(New ItemWithIDAndBaseData(sDisplay, gZone.id, m_groupData))
 
@@ -315,10 +315,10 @@ Public Class frmGroups
                         Dim tz As TimezoneData = DirectCast(Me.m_lstTimezones.Find(Function(ByVal _tz As BaseData)
                                                                                        Return _tz.id = gHoliday.timezone_id
                                                                                    End Function), TimezoneData)
-                        sDisplay &= " (" & tz.name & ")"
+                        If tz IsNot Nothing Then sDisplay &= " (" & tz.name & ")"
                     End If
+                    Me.lstGroupsHolidaysSelected.Items.Add(New ItemWithIDAndBaseData(sDisplay, gHoliday.id, m_groupData))
                 End If
-                Me.lstGroupsHolidaysSelected.Items.Add(New ItemWithIDAndBaseData(sDisplay, gHoliday.id, m_groupData))
             Next
             Me.lstGroupsHolidaysSelected.EndUpdate()
             'add group holidays selected to dependency list so that they get deleted
