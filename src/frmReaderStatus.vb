@@ -144,7 +144,7 @@ Public Class frmReaderStatus
         If Not r.reader_status.last_synced_at.HasValue Then
             lvi.SubItems(1).Text = "Unknown"
         Else
-            lvi.SubItems(1).Text = FormatTime(r.reader_status.last_synced_at.Value)
+            lvi.SubItems(1).Text = FormatTime(r.reader_status.last_synced_at.Value.ToString(CultureInfo.InvariantCulture))
         End If
         lvi.SubItems(2).Text = r.reader_status.last_ip_address
 
@@ -170,7 +170,7 @@ Public Class frmReaderStatus
         If Not r.reader_status.last_synced_at.HasValue Then
             lvi.SubItems.Add("Unknown")
         Else
-            lvi.SubItems.Add(FormatTime(r.reader_status.last_synced_at.Value))
+            lvi.SubItems.Add(FormatTime(r.reader_status.last_synced_at.Value.ToString(CultureInfo.InvariantCulture)))
         End If
         lvi.SubItems.Add(r.reader_status.last_ip_address)
 
@@ -215,11 +215,11 @@ Public Class frmReaderStatus
         End If
 
         Try
+            lstReaderStatuses.BeginUpdate()
             ' While the window is hidden, connect events are dropped. Only a reload brings the
             ' colours back in line.
             If Not Visible Then Return
 
-            lstReaderStatuses.BeginUpdate()
             Dim bFound As Boolean = False
             For Each item As ListViewItem In lstReaderStatuses.Items
                 If item IsNot Nothing Then
@@ -315,7 +315,8 @@ Public Class frmReaderStatus
         Next
         If Not bFound Then
             'Add a new Reader and see if it is connected.
-            AddReaderToListView(rdr, True, lstReaderStatuses)
+            Dim lstConnected As List(Of ReaderData) = m_iAPI.GetConnectedReaderStreams()
+            AddReaderToListView(rdr, lstConnected IsNot Nothing AndAlso lstConnected.Exists(Function(r) r.id = rdr.id), lstReaderStatuses)
         End If
         lstReaderStatuses.EndUpdate()
     End Sub
@@ -503,11 +504,13 @@ Public Class frmReaderStatus
             Dim rData As ReaderData = DirectCast(lvi.Tag, ReaderData)
             Dim rUpdated As ReaderData = lst.Find(Function(x) x.id = rData.id)
             If rUpdated IsNot Nothing Then
-                lvi.Tag = rUpdated
                 rUpdated.notify_offline = bOnline
                 If m_iAPI.UpdateOrCreateDataObject(rUpdated, sError) Then
-                    ' Column 6 changes only when the save reports success.
+                    ' The Tag and column 6 change only when the save reports success.
+                    lvi.Tag = rUpdated
                     lvi.SubItems(6).Text = If(rUpdated.notify_offline, "Enabled", "Disabled")
+                Else
+                    MsgBox(sError)
                 End If
             End If
 

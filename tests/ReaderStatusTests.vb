@@ -73,6 +73,15 @@ Public Class ReaderStatusTests
         Assert.Equal(Color.Goldenrod, Row("Bravo").BackColor)
         Assert.Equal(Color.Yellow, Row("Charlie").BackColor)
         Assert.Equal("Service Connected", frm.tsLblServiceStatus.Text)
+        ' In a day-first culture the same time is shown.
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        Try
+            frm.btnRefresh.PerformClick()
+            Assert.Equal(sSeen, Texts("Alpha")(1))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 
     <Fact>
@@ -166,6 +175,8 @@ Public Class ReaderStatusTests
         Assert.Equal({"Alpha", "Bravo", "Charlie 2"}, Names())
         Assert.True(m_server.UpdateOrCreateDataObject(New DoorData With {.id = 1, .name = "Main"}, ""))
         Assert.Equal({"Main", "Back", "Main"}, frm.lstReaderStatuses.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(4).Text))
+        ' A new reader's setup arrives once it is connected.
+        Sql(m_sFile, "INSERT INTO readers (id, name, guid, door_id, connected) VALUES (7, 'Echo', 'g7', 2, 1)")
         frm.ReaderSetupReceived(New ReaderData With {.id = 7, .name = "Echo", .guid = "g7", .door_id = 2})
         Assert.Equal(Color.LimeGreen, Row("Echo").BackColor)
         Sql(m_sFile, "INSERT INTO reader_locations (reader_id, gps_location) VALUES (2, '51.5,-0.1')")
