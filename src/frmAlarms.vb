@@ -92,7 +92,10 @@ Public Class frmAlarms
             ' if enter key is pressed
 
             If (e.KeyChar = Chr(13)) Then
-                If (Integer.TryParse(sVal, m_iPageLocation)) Then
+                Dim iPage As Integer
+                If (Integer.TryParse(sVal, iPage)) Then
+                    ' A typed page outside 1 to the last page goes to the nearest of them.
+                    m_iPageLocation = Math.Max(Math.Min(iPage, m_iLastPage), 1)
                     Me.RefreshAlarms(False)
                     e.Handled = True
                 End If
@@ -190,6 +193,7 @@ Public Class frmAlarms
                 _sWhere = sWhere
             Catch ex As Exception
                 Console.Write(modGeneral.GetExceptionText(ex))
+                MsgBox(ex.Message)
             Finally
                 Microsoft.VisualBasic.Format(oWatch.ElapsedMilliseconds, "##,###,###,##0")
                 adgvAlarms.ResumeLayout()
@@ -347,6 +351,7 @@ Public Class frmAlarms
             writer.Close()
             Return True
         Catch ex As Exception
+            writer.Close()
             MsgBox("Error Creating .csv File: " & ex.Message)
             Return False
         End Try

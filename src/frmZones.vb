@@ -157,11 +157,11 @@ Public Class frmZones
 
             For Each dwBD As DoorData In m_lstDoors
                 ' find door information that references this zone_1_id 
-                Dim zNum As ZoneData = DirectCast(m_lstZones.Find(Function(zn As ZoneData) zn.id = dwBD.zone_1_id), ZoneData)
+                Dim zNum As ZoneData = DirectCast(m_lstZones?.Find(Function(zn As ZoneData) zn.id = dwBD.zone_1_id), ZoneData)
                 If zNum IsNot Nothing Then dwBD.zone_start_name = zNum.name
 
                 ' find door information that references this zone_2_id
-                Dim zNum2 As ZoneData = DirectCast(m_lstZones.Find(Function(zn As ZoneData) zn.id = dwBD.zone_2_id), ZoneData)
+                Dim zNum2 As ZoneData = DirectCast(m_lstZones?.Find(Function(zn As ZoneData) zn.id = dwBD.zone_2_id), ZoneData)
                 If zNum2 IsNot Nothing Then dwBD.zone_end_name = zNum2.name
 
                 ' If the reader list failed to load, the reader names keep whatever the door

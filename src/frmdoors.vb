@@ -379,6 +379,7 @@ Public Class frmDoors
             End If
         Catch ex As Exception
             sErr = "Exception in VerifyGoodData : " & ex.Message
+            bGood = False
         End Try
 
 

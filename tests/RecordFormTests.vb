@@ -121,6 +121,20 @@ Public Class RecordFormTests
     End Sub
 
     <Fact>
+    Public Sub Groups_AnEntryWhoseTimezoneWasDeletedLoadsUnderItsOwnName()
+        EditorKit.Run(Sub(k)
+                          Dim gate = k.Add(New ReaderData With {.name = "Gate"})
+                          Dim days = k.Add(New TimezoneData With {.name = "Days"})
+                          Dim g = k.Add(New GroupData With {.name = "Staff"})
+                          k.Add(New GroupReaderData With {.group_id = g.id, .reader_id = gate.id, .timezone_id = days.id})
+                          Assert.True(k.Server.DeleteDataObject(days, ""))
+                          Dim frm = k.Open(Function(ed) New frmGroups(k.Server, ed, Nothing))
+                          Assert.True(k.Ed.SelectRecord(g.id))
+                          Assert.Equal({"Gate"}, Texts(frm.lstGroupsReadersSelected.Items))
+                      End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Zones_AZoneSavedInTheOpenWindowIsOfferedAsParent_AndNamedInTheDoorsGrid()
         EditorKit.Run(Sub(k)
                           Dim frm = k.Open(Function(ed) New frmZones(k.Server, ed, Nothing))
@@ -363,10 +377,16 @@ Public Class RecordFormTests
                           frm.txtPreLast.Text = "Vee"
                           frm.txtPreEmail.Text = "val@example.com"
                           Pick(frm.cboPreSponsor, "Ann Lee")
+                          frm.dtpPreArrivalDate.Value = #3/4/2027#
+                          frm.nudPreDays.Value = 3
                           Assert.True(k.Ed.SaveRecord())
                           Dim p As PreRegistrationData = k.Rows(Of PreRegistrationData)().Single()
-                          Assert.Equal(("Val", "Vee", "val@example.com", ann.id), (p.visitor_first_name, p.visitor_last_name, p.visitor_email, p.sponsor_id))
+                          Assert.Equal(("Val", "Vee", "val@example.com", ann.id, #3/4/2027#, 3), (p.visitor_first_name, p.visitor_last_name, p.visitor_email, p.sponsor_id, p.arrival_date, p.days))
                           Assert.Equal("Ann Lee", frm.cboPreSponsor.Text)
+                          k.Ed.AddNew()
+                          Assert.Equal(0D, frm.nudPreDays.Value)
+                          Assert.True(k.Ed.SelectRecord(p.id))
+                          Assert.Equal((#3/4/2027#, 3D), (frm.dtpPreArrivalDate.Value, frm.nudPreDays.Value))
                           ' The list's filter finds it by its sponsor's name.
                           k.Ed.txtFilter.Text = "ann l"
                           Assert.Equal(1, k.Ed.lstRecords.Items.Count)
@@ -391,6 +411,18 @@ Public Class RecordFormTests
                           Assert.Equal(("Staff", True, True, True, card.id), (p.name, p.is_default, p.can_login_handheld, p.is_handheld_admin, p.badge_layout_id))
                           k.Ed.AddNew()
                           Assert.Equal(("", False, False, False, ""), (frm.txtUserProfileName.Text, frm.chkIsDefault.Checked, frm.chkProfileCanLogin.Checked, frm.chkProfileHandheldAdmin.Checked, frm.cboBadgeLayout.Text))
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ADuplicateLookupThatFailsRefusesTheName()
+        EditorKit.Run(Sub(k)
+                          Dim frm = k.Open(Function(ed) New frmVehicleTypes(k.Server, ed, Nothing))
+                          frm.txtName.Text = "Van"
+                          Sql(k.DataFile, "ALTER TABLE vehicle_types RENAME TO vehicle_types_gone")
+                          Dim sErr As String = ""
+                          Assert.False(frm.VerifyGoodData(sErr))
+                          Assert.Contains("no such table", sErr)
                       End Sub)
     End Sub
 
