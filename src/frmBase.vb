@@ -146,32 +146,32 @@ Public MustInherit Class frmBase
     End Function
 
     Protected Sub AddSetRecordDirtyHandlers(parent As Control)
-        For Each ePropChanged As Control In parent.Controls
+        For Each ctl As Control In parent.Controls
             Try
-                If ePropChanged.Name.Contains("Debug") Then Continue For
-                If ePropChanged Is Nothing Then Continue For
-                If TypeOf ePropChanged.Tag Is String AndAlso ePropChanged.Tag.ToString().ToLower().Contains("skip") Then Continue For
+                If ctl.Name.Contains("Debug") Then Continue For
+                If ctl Is Nothing Then Continue For
+                If TypeOf ctl.Tag Is String AndAlso ctl.Tag.ToString().ToLower().Contains("skip") Then Continue For
             Catch ex As Exception
 
             End Try
 
-            If ePropChanged.HasChildren Then
-                AddSetRecordDirtyHandlers(ePropChanged)
-            ElseIf TypeOf ePropChanged Is TextBox Then
-                AddHandler CType(ePropChanged, TextBox).TextChanged, AddressOf RecordIsDirtySub
-            ElseIf TypeOf ePropChanged Is ComboBox Then
-                Dim box As ComboBox = CType(ePropChanged, ComboBox)
+            If ctl.HasChildren Then
+                AddSetRecordDirtyHandlers(ctl)
+            ElseIf TypeOf ctl Is TextBox Then
+                AddHandler CType(ctl, TextBox).TextChanged, AddressOf RecordIsDirtySub
+            ElseIf TypeOf ctl Is ComboBox Then
+                Dim box As ComboBox = CType(ctl, ComboBox)
                 AddHandler box.SelectedIndexChanged, AddressOf RecordIsDirtySub
                 AddHandler box.TextChanged, AddressOf RecordIsDirtySub
-            ElseIf TypeOf ePropChanged Is ListBox Then
-            ElseIf TypeOf ePropChanged Is CheckBox Then
-                AddHandler CType(ePropChanged, CheckBox).CheckedChanged, AddressOf RecordIsDirtySub
-            ElseIf TypeOf ePropChanged Is DateTimePicker Then
-                Dim d As DateTimePicker = CType(ePropChanged, DateTimePicker)
+            ElseIf TypeOf ctl Is ListBox Then
+            ElseIf TypeOf ctl Is CheckBox Then
+                AddHandler CType(ctl, CheckBox).CheckedChanged, AddressOf RecordIsDirtySub
+            ElseIf TypeOf ctl Is DateTimePicker Then
+                Dim d As DateTimePicker = CType(ctl, DateTimePicker)
                 AddHandler d.ValueChanged, AddressOf RecordIsDirtySub
                 AddHandler d.KeyDown, AddressOf RecordIsDirtySub
-            ElseIf TypeOf ePropChanged Is RadioButton Then
-                AddHandler CType(ePropChanged, RadioButton).CheckedChanged, AddressOf RecordIsDirtySub
+            ElseIf TypeOf ctl Is RadioButton Then
+                AddHandler CType(ctl, RadioButton).CheckedChanged, AddressOf RecordIsDirtySub
             End If
         Next
     End Sub
@@ -256,7 +256,7 @@ Public MustInherit Class frmBase
                         SetFocusToTextBox(CType(ctrlEdit, TextBox))
                         Exit For
                     End If
-                ElseIf InStr(ctrlEdit.Text, Chr(34)) > 0 Then
+                ElseIf InStr(ctrlEdit.Text, ControlChars.Quote) > 0 Then
                     bAllGood = False
                     sErr = sCheckText & " " & GetLocalizedResource("contains_invalid_characters")
                     getParentTab(ctrlEdit)
