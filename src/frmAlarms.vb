@@ -91,7 +91,7 @@ Public Class frmAlarms
             Dim sVal As String = BindingNavigatorPositionItem.Text
             ' if enter key is pressed
 
-            If (e.KeyChar = Chr(13)) Then
+            If (e.KeyChar = ControlChars.Cr) Then
                 Dim iPage As Integer
                 If (Integer.TryParse(sVal, iPage)) Then
                     ' A typed page outside 1 to the last page goes to the nearest of them.

@@ -74,7 +74,7 @@ Public Class frmHolidays
             SetFocusToTextBox(txtHldName)
             sErr = "Holidays" + GetLocalizedResource("frmMain_7871__name_can_not_be_empty")
             Return False
-        ElseIf InStr(txtHldName.Text, Chr(34)) > 0 Then
+        ElseIf InStr(txtHldName.Text, ControlChars.Quote) > 0 Then
             'if name contains a double quote
             SetFocusToTextBox(txtHldName)
             sErr = "Holidays" + GetLocalizedResource("frmMain_7874__name_contains_invalid_characters")

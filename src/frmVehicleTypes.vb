@@ -74,9 +74,8 @@ Public Class frmVehicleTypes : Inherits frmBase
 
         If Not VerifyNameLength("Vehicle Types", txtName, sErr, 255) Then Return False
 
-        ' Chr(34) is the double quote. Any name containing one is rejected before the shared
-        ' checks run.
-        If InStr(txtName.Text, Chr(34)) > 0 Then
+        ' Any name containing a double quote is rejected before the shared checks run.
+        If InStr(txtName.Text, ControlChars.Quote) > 0 Then
             sErr = GetLocalizedResource("frmMain_7857_Company_name_contains_invalid_characters")
             SetFocusToTextBox(txtName)
             Return False

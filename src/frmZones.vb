@@ -225,7 +225,7 @@ Public Class frmZones
             SetFocusToTextBox(txtZoneName)
             sErr = "Zone" & Me.GetLocalizedResource("frmMain_7871__name_can_not_be_empty")
             bIsGood = False
-        ElseIf InStr(txtZoneName.Text, Chr(34)) > 0 Then
+        ElseIf InStr(txtZoneName.Text, ControlChars.Quote) > 0 Then
             SetFocusToTextBox(txtZoneName)
             sErr = "Zone" & Me.GetLocalizedResource("frmMain_7874__name_contains_invalid_characters")
             bIsGood = False

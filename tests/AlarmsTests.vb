@@ -72,7 +72,7 @@ Public Class AlarmsTests
         Assert.Equal("Alarm 60", Cells("Description")(0))
         ' A typed page number, taken on Enter.
         frm.BindingNavigatorPositionItem.Text = "2"
-        Raise(frm.BindingNavigatorPositionItem, "OnKeyPress", New KeyPressEventArgs(Chr(13)))
+        Raise(frm.BindingNavigatorPositionItem, "OnKeyPress", New KeyPressEventArgs(ControlChars.Cr))
         Assert.Equal("Alarm " & (60 - iSize), Cells("Description")(0))
         ' A taller window holds a bigger page.
         frm.BindingNavigatorMoveFirstItem.PerformClick()
