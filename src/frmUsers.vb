@@ -52,7 +52,7 @@ Partial Public Class frmUsers
     Dim m_UDFs As List(Of BaseData) = Nothing
     Dim bp As cBadgePrinting = Nothing
 
-    Private _tabOpContext As OperationContextCollection = Nothing
+    Private m_opContext As OperationContextCollection = Nothing
 
     Public Delegate Sub ViewUserHistoryEventHandler(ByVal iUserID As Integer)
 
@@ -913,12 +913,12 @@ Partial Public Class frmUsers
 #Region "Async Database UI Population"
 
     ''' <summary>
-    ''' Fills every lookup list on the edit form. The operation context is kept in _tabOpContext,
+    ''' Fills every lookup list on the edit form. The operation context is kept in m_opContext,
     ''' which ValidateBadgeAsync also uses. Any exception becomes a failed ErrorResult carrying its
     ''' message.
     ''' </summary>
     Private Async Function LoadListsAsync(opContext As OperationContextCollection) As Task(Of ErrorResult)
-        _tabOpContext = opContext
+        m_opContext = opContext
         Dim bSuccess As Boolean = True
         Dim sMessage As String = ""
 
@@ -1078,7 +1078,7 @@ Partial Public Class frmUsers
         ' The id condition leaves out the badge being edited.
         Dim sWhere As String = " deleted_at is null and badge_no = '" & sBadgeNo & "' and ISNULL(facility_code,'-1') = '" & sFacilityCode & "' and id <> " & CStr(oBadge.id) & " and exists (select id from users where id = badges.user_id and deleted_at IS NULL)"
 
-        Dim lstBadges As List(Of BaseData) = Await GetListAsync(ApplicationDataTypes.Badges, sWhere, " badge_no ASC", _tabOpContext.CreateOperationId)
+        Dim lstBadges As List(Of BaseData) = Await GetListAsync(ApplicationDataTypes.Badges, sWhere, " badge_no ASC", m_opContext.CreateOperationId)
 
         ' On a match the error is logged and shown, and the method returns at once, skipping the
         ' in-form check.

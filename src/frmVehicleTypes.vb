@@ -1,4 +1,3 @@
-Imports ServiceModel.Cancellation
 Imports System.Configuration
 Imports Ralvaria.Forms
 Imports Ralvaria.Models
@@ -7,7 +6,7 @@ Imports XPressEntry
 Public Class frmVehicleTypes : Inherits frmBase
 
     Private m_vehicleTypeData As VehicleTypeData
-    Private _tabCancellationToken As OperationContextCollection = Nothing
+    Private m_opContext As OperationContextCollection = Nothing
 
     Public Sub New(ByVal api As IXPressEntryAPI, thisParentForm As frmAddEditInfo, ByVal settings As ApplicationSettingsBase)
         MyBase.New(api, thisParentForm, settings)
@@ -33,8 +32,8 @@ Public Class frmVehicleTypes : Inherits frmBase
     End Sub
 
 
-    Public Overrides Async Function LoadFormData(cancellationToken As OperationContextCollection) As Task(Of ErrorResult)
-        _tabCancellationToken = cancellationToken
+    Public Overrides Async Function LoadFormData(opContext As OperationContextCollection) As Task(Of ErrorResult)
+        m_opContext = opContext
         ' Pairs the name box with its label for VerifyData.
         m_lstControlsToValidate.Add(New KeyValuePair(Of Control, Control)(txtName, lblName))
         Return New ErrorResult
