@@ -344,25 +344,25 @@ Partial Public Class frmUsers
         Dim where As String = " deleted_at IS NULL" _
             & " AND user_id=" & m_ID
 
-        Dim sortby As String = ""
-        Dim oBadges As List(Of BaseData) = m_cXPEAPIService.FindDataObjects(ApplicationDataTypes.badges, where, -1, -1, "", sortby, "")
+        Dim sErr As String = ""
+        Dim oBadges As List(Of BaseData) = m_cXPEAPIService.FindDataObjects(ApplicationDataTypes.badges, where, -1, -1, "", sErr, "")
 
         For Each oBadge As BadgeData In oBadges
             BadgeListToUpdate.Add(oBadge)
         Next
 
-        Dim regDelBadges As New List(Of String)
+        Dim lstDeletedBadgeNos As New List(Of String)
 
         ' Only BadgeData among the removed dependencies reaches the readers.
         If DependenciesRemoved.Count > 0 Then
             For Each oBaseData As BaseData In DependenciesRemoved
                 If TypeOf (oBaseData) Is BadgeData Then
-                    regDelBadges.Add(CType(oBaseData, BadgeData).badge_no)
+                    lstDeletedBadgeNos.Add(CType(oBaseData, BadgeData).badge_no)
                 End If
             Next
         End If
 
-        m_cXPEAPIService.RFID_NotifyReadersToUpdatePersonel(BadgeListToUpdate, regDelBadges)
+        m_cXPEAPIService.RFID_NotifyReadersToUpdatePersonel(BadgeListToUpdate, lstDeletedBadgeNos)
     End Sub
 
     ''' <summary>
@@ -575,16 +575,16 @@ Partial Public Class frmUsers
                 ' False, so a missing date also takes the ResetDTP branch. Dates up to 1 Feb 1970
                 ' are shown as no date as well.
                 If m_SelectedUserData.start_date > New Date(1970, 2, 1) Then
-                    Dim msd As Date = m_SelectedUserData.start_date.Value
+                    Dim dStart As Date = m_SelectedUserData.start_date.Value
                     ' Setting Value outside MinDate..MaxDate throws, so an out-of-range date
                     ' blanks the picker instead.
-                    If msd > dtpUserStartDate.MinDate AndAlso msd < dtpUserStartDate.MaxDate Then
+                    If dStart > dtpUserStartDate.MinDate AndAlso dStart < dtpUserStartDate.MaxDate Then
                         dtpUserStartDate.Checked = True
-                        dtpUserStartDate.Value = msd.ToLocalTime
+                        dtpUserStartDate.Value = dStart.ToLocalTime
                         dtpUserStartDate.CustomFormat = m_Settings.TimestampDisplayFormat
                         ' Tag keeps the date as stored, while Value shows it converted to local
                         ' time.
-                        dtpUserStartDate.Tag = msd
+                        dtpUserStartDate.Tag = dStart
                     Else
                         ResetDTP(dtpUserStartDate)
                     End If
@@ -600,12 +600,12 @@ Partial Public Class frmUsers
             Try
                 ' Same rules as start_date.
                 If m_SelectedUserData.end_date > New Date(1970, 2, 1) Then
-                    Dim sed As Date = m_SelectedUserData.end_date.Value
-                    If sed > dtpUserEndDate.MinDate AndAlso sed < dtpUserEndDate.MaxDate Then
-                        dtpUserEndDate.Value = sed.ToLocalTime
+                    Dim dEnd As Date = m_SelectedUserData.end_date.Value
+                    If dEnd > dtpUserEndDate.MinDate AndAlso dEnd < dtpUserEndDate.MaxDate Then
+                        dtpUserEndDate.Value = dEnd.ToLocalTime
                         dtpUserEndDate.Checked = True
                         dtpUserEndDate.CustomFormat = m_Settings.TimestampDisplayFormat
-                        dtpUserEndDate.Tag = sed
+                        dtpUserEndDate.Tag = dEnd
                     Else
                         ResetDTP(dtpUserEndDate)
                     End If
@@ -743,14 +743,13 @@ Partial Public Class frmUsers
 
                 For Each item As Ralvaria.Forms.ItemWithID In lstGroupsUsers.SelectedItems
 
-                    If CType(m_lstGroupUsers.Find(Function(gu As GroupUserData) gu.group_id = item.ID), GroupUserData) Is Nothing Then
+                    If m_lstGroupUsers.Find(Function(gu As GroupUserData) gu.group_id = item.ID) Is Nothing Then
 
                         Dim oGroupUser As New GroupUserData()
                         oGroupUser.user_id = m_ID
                         Dim sName As String = item.Name
-                        Dim bi As Integer = item.ID
 
-                        oGroupUser.group_id = bi
+                        oGroupUser.group_id = item.ID
 
                         ' Every new link is shown with "-1" as its item ID.
                         lstGroupsUsersSelected.Items.Add(New ItemWithIDAndBaseData(sName, CStr(-1), oGroupUser))
@@ -782,14 +781,13 @@ Partial Public Class frmUsers
 
                 For Each item As Ralvaria.Forms.ItemWithID In lstTimezones.SelectedItems
 
-                    If CType(m_lstTimezoneUsers.Find(Function(tu As TimezonesUserData) tu.timezone_id = item.ID), TimezonesUserData) Is Nothing Then
+                    If m_lstTimezoneUsers.Find(Function(tu As TimezonesUserData) tu.timezone_id = item.ID) Is Nothing Then
 
                         Dim oTimezoneUser As New TimezonesUserData
                         oTimezoneUser.user_id = m_ID
                         Dim sName = item.Name
-                        Dim bi As Integer = item.ID
 
-                        oTimezoneUser.timezone_id = bi
+                        oTimezoneUser.timezone_id = item.ID
 
                         lstUserTimezonesSelected.Items.Add(New ItemWithIDAndBaseData(sName, CStr(-1), oTimezoneUser))
 
@@ -816,14 +814,13 @@ Partial Public Class frmUsers
 
                 For Each item As Ralvaria.Forms.ItemWithID In lstVehicleTypes.SelectedItems
 
-                    If CType(m_lstVehicleTypesUsers.Find(Function(tu As UserVehicleTypeData) tu.vehicle_type_id = item.ID), UserVehicleTypeData) Is Nothing Then
+                    If m_lstVehicleTypesUsers.Find(Function(tu As UserVehicleTypeData) tu.vehicle_type_id = item.ID) Is Nothing Then
 
                         Dim oVehicleTypeUser As New UserVehicleTypeData
                         oVehicleTypeUser.user_id = m_ID
                         Dim sName = item.Name
-                        Dim bi As Integer = item.ID
 
-                        oVehicleTypeUser.vehicle_type_id = bi
+                        oVehicleTypeUser.vehicle_type_id = item.ID
 
                         lstUserVehicleTypesSelected.Items.Add(New ItemWithIDAndBaseData(sName, CStr(-1), oVehicleTypeUser))
 
@@ -864,14 +861,13 @@ Partial Public Class frmUsers
 
                     ' Duplicates are found by zone id alone. A zone already assigned is skipped
                     ' even when a different timezone is picked.
-                    If CType(m_lstZonesUsers.Find(Function(z As UserZoneData) z.zone_id = item.ID), UserZoneData) Is Nothing Then
+                    If m_lstZonesUsers.Find(Function(z As UserZoneData) z.zone_id = item.ID) Is Nothing Then
 
                         Dim oZoneUser As New UserZoneData
                         oZoneUser.user_id = m_ID
                         Dim sName As String = item.Name
 
-                        Dim bi As Integer = item.ID
-                        oZoneUser.zone_id = bi
+                        oZoneUser.zone_id = item.ID
 
                         ' A timezone ID of -1 counts as no timezone. Otherwise its name is added
                         ' to the text, e.g. "Lobby (Night)".
@@ -1092,7 +1088,7 @@ Partial Public Class frmUsers
 
         ' This check applies only to a new badge (id -1). It compares the raw badge_no and
         ' facility_code with the badges already held in m_lstBadges.
-        If CType(m_lstBadges.Find(Function(b As BadgeData) b.badge_no = oBadge.badge_no AndAlso b.facility_code = oBadge.facility_code), BadgeData) IsNot Nothing AndAlso oBadge.id = -1 Then
+        If m_lstBadges.Find(Function(b As BadgeData) b.badge_no = oBadge.badge_no AndAlso b.facility_code = oBadge.facility_code) IsNot Nothing AndAlso oBadge.id = -1 Then
             DatabaseLogger.AddToDatabaseLog("Badge already added for the user!")
             m_cXPEAPIService.ShowErrorMessage("Badge already added for the user!")
             sMessage = "Badge already added for the user!"
@@ -1249,11 +1245,11 @@ Partial Public Class frmUsers
     ''' Lists the user's entries by the given name; each row carries its entry, as the add handlers'
     ''' rows do.
     ''' </summary>
-    Private Sub FillAssignedList(lst As ListBox, lstEntries As List(Of BaseData), sNameOf As Func(Of BaseData, String))
+    Private Sub FillAssignedList(lst As ListBox, lstEntries As List(Of BaseData), getName As Func(Of BaseData, String))
         lst.Items.Clear()
 
         For Each oEntry As BaseData In lstEntries
-            lst.Items.Add(New ItemWithIDAndBaseData(sNameOf(oEntry), CStr(oEntry.id), oEntry))
+            lst.Items.Add(New ItemWithIDAndBaseData(getName(oEntry), CStr(oEntry.id), oEntry))
         Next
     End Sub
 
