@@ -40,7 +40,7 @@ Public Class frmAlarms
         Dim ackitem As ToolStripMenuItem = New ToolStripMenuItem("Acknowledge")
         AddHandler ackitem.Click, AddressOf SelectRowMenuItem_Click
         m_rowMenuStrip.Items.Add(ackitem)
-        AddHandler adgvAlarms.MouseClick, AddressOf adgvDetails_MouseClick
+        AddHandler adgvAlarms.MouseClick, AddressOf adgvAlarms_MouseClick
     End Sub
 
     Private Sub ResetPagination()
@@ -105,9 +105,6 @@ Public Class frmAlarms
 
     Public Sub RefreshAlarms(Optional ByVal bClearFilter As Boolean = False, Optional ByVal e As AdvancedDataGridViewSearchToolBarSearchEventArgs = Nothing)
         If (m_bLoadingForm = False AndAlso m_bFillingLog = False AndAlso Me.Visible AndAlso Me.IsHandleCreated) Then
-            Dim oWatch As New Stopwatch()
-            oWatch.Start()
-
             Try
                 Dim sErr As String = ""
 
@@ -157,9 +154,7 @@ Public Class frmAlarms
                     UpdateBindingNavigatorsWithLocalVariables()
                 End If
 
-                Dim numRows As Integer = m_iPageSize
-
-                _dataSet = m_iAPI.GetAlarms(If(m_bOnlyUnacknowledged = True, sQueryWhere, sWhere), numRows, iOffset)
+                _dataSet = m_iAPI.GetAlarms(If(m_bOnlyUnacknowledged = True, sQueryWhere, sWhere), m_iPageSize, iOffset)
 
                 If (_dataSet IsNot Nothing AndAlso _dataSet.Tables.Count <> 0 AndAlso _dataSet.Tables(0) IsNot Nothing) Then
                     _dataTable = _dataSet.Tables(0)
@@ -195,7 +190,6 @@ Public Class frmAlarms
                 Console.Write(modGeneral.GetExceptionText(ex))
                 MsgBox(ex.Message)
             Finally
-                Microsoft.VisualBasic.Format(oWatch.ElapsedMilliseconds, "##,###,###,##0")
                 adgvAlarms.ResumeLayout()
                 rtbAlarmData.ResumePaint()
                 m_bFillingLog = False
@@ -230,15 +224,15 @@ Public Class frmAlarms
                 .Columns("Type").DisplayIndex = 2
             End If
         End With
-        Dim searchBarConfigured As Boolean = False
+        Dim bSearchBarNeedsColumns As Boolean = False
         If adgvAlarms.DisplayedColumnCount(True) Then
             'Only set the searchbar column comboBox items if they haven't already been set
             Try
-                searchBarConfigured = CBool((DirectCast(AdvancedDataGridViewSearchToolBar1.Items(1), ToolStripComboBox).Items.Count = 1))
+                bSearchBarNeedsColumns = (DirectCast(AdvancedDataGridViewSearchToolBar1.Items(1), ToolStripComboBox).Items.Count = 1)
             Catch ex As Exception
-                searchBarConfigured = True
+                bSearchBarNeedsColumns = True
             End Try
-            If (searchBarConfigured = True) Then
+            If (bSearchBarNeedsColumns = True) Then
                 AdvancedDataGridViewSearchToolBar1.SuspendLayout()
                 AdvancedDataGridViewSearchToolBar1.SetColumns(adgvAlarms.Columns)
                 AdvancedDataGridViewSearchToolBar1.ResumeLayout()
@@ -260,7 +254,7 @@ Public Class frmAlarms
         tsbAcknowledgeAll.Enabled = Not bAcknowledgedAll
     End Sub
 
-    Private Sub adgvDetails_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles adgvAlarms.DataError
+    Private Sub adgvAlarms_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles adgvAlarms.DataError
         Console.Write(sender)
     End Sub
 
@@ -564,7 +558,6 @@ Public Class frmAlarms
             Dim parsedFilterVal As DateTime = DateTime.ParseExact(originalValue, "M/d/yyyy h:mm:ss tt", System.Globalization.CultureInfo.InvariantCulture)
             Dim localTimeZone As TimeZoneInfo = TimeZoneInfo.Local
             Dim utcDateTime As DateTime = TimeZoneInfo.ConvertTimeToUtc(parsedFilterVal, localTimeZone)
-            utcDateTime.ToString("M/d/yyyy h:mm:ss tt", System.Globalization.CultureInfo.InvariantCulture)
             Dim formattedUtcString As String = utcDateTime.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
 
             ' Replace the original datetime format with the UTC format, and handle datetime string issues involving % chars from UI
@@ -608,7 +601,7 @@ Public Class frmAlarms
         Return sWhere
 
     End Function
-    Private Sub adgvDetails_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles adgvAlarms.SelectionChanged
+    Private Sub adgvAlarms_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles adgvAlarms.SelectionChanged
         If (m_bLoadingForm = False) Then
             DisplaySelectedAlarmRows()
         End If
@@ -632,14 +625,14 @@ Public Class frmAlarms
             If dr Is Nothing Then Exit For
 
             Dim data As String = CStr(dr("Description"))
-            Dim filter As String = ""
+            Dim sAlarmText As String = ""
 
-            filter = filter & modFormsGlobalCalls.GetLocalizedResource("frmMain_9497_Type_") & dr("Type") & vbNewLine
-            filter = filter & modFormsGlobalCalls.GetLocalizedResource("frmMain_9498_Time_") & dr("Timestamp") & vbNewLine
-            filter = filter & (modFormsGlobalCalls.GetLocalizedResource("frmAlarms_Source") & dr("Source") & vbNewLine)
-            filter = filter & modFormsGlobalCalls.GetLocalizedResource("frmMain_9499_Data_") & vbNewLine & data & vbNewLine
+            sAlarmText = sAlarmText & modFormsGlobalCalls.GetLocalizedResource("frmMain_9497_Type_") & dr("Type") & vbNewLine
+            sAlarmText = sAlarmText & modFormsGlobalCalls.GetLocalizedResource("frmMain_9498_Time_") & dr("Timestamp") & vbNewLine
+            sAlarmText = sAlarmText & (modFormsGlobalCalls.GetLocalizedResource("frmAlarms_Source") & dr("Source") & vbNewLine)
+            sAlarmText = sAlarmText & modFormsGlobalCalls.GetLocalizedResource("frmMain_9499_Data_") & vbNewLine & data & vbNewLine
 
-            rtbAlarmData.Text &= filter
+            rtbAlarmData.Text &= sAlarmText
 
             If (i < adgvAlarms.SelectedRows.Count - 1) Then
                 rtbAlarmData.Text &= vbNewLine
@@ -727,7 +720,7 @@ Public Class frmAlarms
         End If
     End Sub
 
-    Private Sub adgvDetails_MouseClick(sender As Object, e As MouseEventArgs) Handles adgvAlarms.Click
+    Private Sub adgvAlarms_MouseClick(sender As Object, e As MouseEventArgs) Handles adgvAlarms.Click
         Dim bHasUnackRows As Boolean = False
         Dim iUnackRows As Integer = 0
         If e.Button = System.Windows.Forms.MouseButtons.Right Then
@@ -794,7 +787,7 @@ Public Class frmAlarms
     Private Sub AdvancedDataGridViewSearchToolBar1_Search(sender As Object, e As AdvancedDataGridViewSearchToolBarSearchEventArgs) Handles AdvancedDataGridViewSearchToolBar1.Search
         RefreshAlarms(False, e)
     End Sub
-    Private Sub adgvDetails_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles adgvAlarms.CellContentClick
+    Private Sub adgvAlarms_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles adgvAlarms.CellContentClick
         If e IsNot Nothing AndAlso Not m_bFillingLog AndAlso Not m_bLoadingForm AndAlso (e.RowIndex >= 0) AndAlso adgvAlarms.Columns(e.ColumnIndex).Name = "Acknowledged" Then
             Dim row As DataGridViewRow = adgvAlarms.Rows(e.RowIndex)
             Dim bAck As Boolean = Convert.ToBoolean(row.Cells("Acknowledged").Value)
