@@ -13,29 +13,28 @@ Public Class frmShowBadges
 
     Dim m_bSubmitting As Boolean
 
-    Public Sub fillBadgeGrid(ByVal m_lstBadgeTypes As List(Of BaseData), ByVal m_lstBadges As List(Of BaseData), ByVal m_settings As XPressEntry.cSettingsVariables, ByVal m_bAllowUpdateBadge As Boolean)
+    Public Sub fillBadgeGrid(ByVal lstBadgeTypes As List(Of BaseData), ByVal lstBadges As List(Of BaseData), ByVal settings As XPressEntry.cSettingsVariables, ByVal bAllowUpdateBadge As Boolean)
         dgvBadges.Rows.Clear()
 
         Dim btypecol As DataGridViewComboBoxColumn = dgvBadges.Columns("colBadgeType")
         btypecol.Items.Clear()
-        If m_lstBadgeTypes IsNot Nothing Then
-            For Each btype As BadgeTypeData In m_lstBadgeTypes
+        If lstBadgeTypes IsNot Nothing Then
+            For Each btype As BadgeTypeData In lstBadgeTypes
                 btypecol.Items.Add(New ItemWithID(btype.name, CStr(btype.id)))
             Next
         End If
         ' These names must match ItemWithID's properties, and the cell value is the ID string
-        ' built at 354.
+        ' built above.
         btypecol.ValueMember = "ID"
         btypecol.DisplayMember = "NAME"
 
         'have to fill this grid manually this because it requires many different data types 
         'in a grid that has more than # of rows
         Dim bBattery As Boolean = False
-        If m_lstBadges IsNot Nothing AndAlso m_lstBadges.Count > 0 Then
-            For Each lstbadge As BadgeData In m_lstBadges
-                Dim badge As BadgeData = lstbadge
-                ' m_lstBadgeTypes must not be Nothing whenever badges are passed.
-                Dim badgeType As BadgeTypeData = m_lstBadgeTypes.Find(Function(btype) btype.id = badge.badge_type_id)
+        If lstBadges IsNot Nothing AndAlso lstBadges.Count > 0 Then
+            For Each badge As BadgeData In lstBadges
+                ' lstBadgeTypes must not be Nothing whenever badges are passed.
+                Dim badgeType As BadgeTypeData = lstBadgeTypes.Find(Function(btype) btype.id = badge.badge_type_id)
 
                 Dim drBadgeData() As String ' populate dgvBadges
                 Dim sBattery As String = ""
@@ -65,11 +64,11 @@ Public Class frmShowBadges
                 Dim dLocalExpired As DateTime = Nothing
                 If badge.activation_date IsNot Nothing Then
                     dLocalActivated = badge.activation_date.Value.ToLocalTime
-                    sActivated = dLocalActivated.Date.ToString(m_settings.TimestampDisplayFormat)
+                    sActivated = dLocalActivated.Date.ToString(settings.TimestampDisplayFormat)
                 End If
                 If badge.expiration_date IsNot Nothing Then
                     dLocalExpired = badge.expiration_date.Value.ToLocalTime
-                    sExpires = dLocalExpired.Date.ToString(m_settings.TimestampDisplayFormat)
+                    sExpires = dLocalExpired.Date.ToString(settings.TimestampDisplayFormat)
                 End If
 
                 Dim badgeTypeID As Integer = badge.badge_type_id
@@ -94,14 +93,14 @@ Public Class frmShowBadges
         dgvBadges.Columns("colBattery").Visible = bBattery
 
         'external id
-        If m_settings.BShowBadgeExternalIdInGrid = True Then
+        If settings.BShowBadgeExternalIdInGrid = True Then
             dgvBadges.Columns("colExternalID").Visible = True
         Else
             dgvBadges.Columns("colExternalID").Visible = False
         End If
 
         'pin
-        If m_settings.BShowBadgePINInGrid = True Then
+        If settings.BShowBadgePINInGrid = True Then
             dgvBadges.Columns("colPIN").Visible = True
             dgvBadges.Columns("colPinExempt").Visible = True
         Else
@@ -110,20 +109,20 @@ Public Class frmShowBadges
         End If
 
         'facility code
-        dgvBadges.Columns("colFacilityCode").Visible = m_settings.BShowFacilityCodeInGrid
+        dgvBadges.Columns("colFacilityCode").Visible = settings.BShowFacilityCodeInGrid
 
         ' User Defined Fields
-        dgvBadges.Columns("colBDF1").Visible = m_settings.BShowBDF1
-        If m_settings.BShowBDF1 Then dgvBadges.Columns("colBDF1").HeaderText = New UDFWithType(m_settings.BDFWithType1).sName
+        dgvBadges.Columns("colBDF1").Visible = settings.BShowBDF1
+        If settings.BShowBDF1 Then dgvBadges.Columns("colBDF1").HeaderText = New UDFWithType(settings.BDFWithType1).sName
 
-        dgvBadges.Columns("colBDF2").Visible = m_settings.BShowBDF2
-        If m_settings.BShowBDF2 Then dgvBadges.Columns("colBDF2").HeaderText = New UDFWithType(m_settings.BDFWithType2).sName
+        dgvBadges.Columns("colBDF2").Visible = settings.BShowBDF2
+        If settings.BShowBDF2 Then dgvBadges.Columns("colBDF2").HeaderText = New UDFWithType(settings.BDFWithType2).sName
 
-        dgvBadges.Columns("colBDF3").Visible = m_settings.BShowBDF3
-        If m_settings.BShowBDF3 Then dgvBadges.Columns("colBDF3").HeaderText = New UDFWithType(m_settings.BDFWithType3).sName
+        dgvBadges.Columns("colBDF3").Visible = settings.BShowBDF3
+        If settings.BShowBDF3 Then dgvBadges.Columns("colBDF3").HeaderText = New UDFWithType(settings.BDFWithType3).sName
 
         ' A disabled grid means nothing can be ticked, so Submit sends an empty list.
-        dgvBadges.Enabled = m_bAllowUpdateBadge
+        dgvBadges.Enabled = bAllowUpdateBadge
         ' This is reset so a refilled dialog asks again on close.
         m_bSubmitting = False
 

@@ -91,7 +91,7 @@ Public Class frmShowQRImage
 
     End Sub
 
-    Private Sub frmShowImage_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+    Private Sub frmShowQRImage_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Resize
 
     End Sub
 
