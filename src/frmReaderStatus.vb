@@ -26,12 +26,12 @@ Public Class frmReaderStatus
         Me.tsLblApplicationName.Text = "XPressEntry Server"
         Me.MenuStrip1.Hide()
 
-        ' Sort the lists by Last Seen Column
-        Dim sortColumns As List(Of Integer) = New List(Of Integer) From
+        ' Last Seen sorts as a date
+        Dim dateTimeColumns As List(Of Integer) = New List(Of Integer) From
             {
-                1
+                cLastSeen.Index
             }
-        lvColumnSorter = New ListViewColumnSorter(sortColumns)
+        lvColumnSorter = New ListViewColumnSorter(dateTimeColumns)
         lstReaderStatuses.ListViewItemSorter = lvColumnSorter
         Me.DoubleBuffered = True
         SetStyle(ControlStyles.OptimizedDoubleBuffer, True)
@@ -54,8 +54,7 @@ Public Class frmReaderStatus
 
     Private Sub ReloadReaderStatus()
         Dim sMsg As String = ""
-        Dim iServer = m_iAPI
-        If iServer Is Nothing Then Return
+        If m_iAPI Is Nothing Then Return
 
         ' If the connected list is Nothing, the whole reload is skipped and the current rows stay.
         Dim lstConnected As List(Of ReaderData) = m_iAPI.GetConnectedReaderStreams()
@@ -78,17 +77,17 @@ Public Class frmReaderStatus
 
                 ' The list is rebuilt from scratch, so every row colour is recalculated.
                 lstReaderStatuses.Items.Clear()
-                For Each rGrp As ReaderData In lst
+                For Each rReader As ReaderData In lst
                     ' Readers with an empty GUID are not listed. Connected state is matched by id.
-                    If Not String.IsNullOrEmpty(rGrp.guid) Then
+                    If Not String.IsNullOrEmpty(rReader.guid) Then
                         Dim bConnected As Boolean = False
                         For Each r As ReaderData In lstConnected
-                            If r.id = rGrp.id Then
+                            If r.id = rReader.id Then
                                 bConnected = True
                                 Exit For
                             End If
                         Next
-                        Call AddReaderToListView(rGrp, bConnected, lstReaderStatuses)
+                        Call AddReaderToListView(rReader, bConnected, lstReaderStatuses)
                     End If
                 Next
 
@@ -138,8 +137,6 @@ Public Class frmReaderStatus
     ''' object passed in.
     ''' </summary>
     Private Sub UpdateReaderListViewItem(r As ReaderData, ByRef lvi As ListViewItem)
-        Dim bBackColor = lvi.BackColor
-        lvi.BackColor = bBackColor
         lvi.Text = r.name
         If Not r.reader_status.last_synced_at.HasValue Then
             lvi.SubItems(1).Text = "Unknown"
@@ -174,12 +171,10 @@ Public Class frmReaderStatus
         End If
         lvi.SubItems.Add(r.reader_status.last_ip_address)
 
-        Dim sVersion As String = ""
         Dim sDoor As String = cSharedClientHelpers.GetDoorNameFromID(m_iAPI, r.door_id)
         Dim sGPSLoc As String = ""
 
-        sVersion = ParseURL(r.reader_status.last_sync_version, "version")
-        lvi.SubItems.Add(sVersion)
+        lvi.SubItems.Add(ParseURL(r.reader_status.last_sync_version, "version"))
         lvi.SubItems.Add(sDoor)
         lvi.SubItems.Add(r.guid)
         lvi.SubItems.Add(If(r.notify_offline, "Enabled", "Disabled"))
@@ -278,14 +273,14 @@ Public Class frmReaderStatus
         End If
 
         lstReaderStatuses.BeginUpdate()
-        For Each rData In lst
+        For Each rStatus In lst
             For Each lvi As ListViewItem In lstReaderStatuses.Items
                 If lvi IsNot Nothing Then
                     Dim rTag As ReaderData = DirectCast(lvi.Tag, ReaderData)
-                    If rTag.id = rData.id Then
+                    If rTag.id = rStatus.id Then
                         ' This replaces the status on the object held in the Tag, so later updates
                         ' of this row see it.
-                        rTag.reader_status = rData
+                        rTag.reader_status = rStatus
                         UpdateReaderListViewItem(rTag, lvi)
                     End If
                 End If
@@ -321,7 +316,7 @@ Public Class frmReaderStatus
         lstReaderStatuses.EndUpdate()
     End Sub
 
-    Public Delegate Sub DoorChangeDelegate(rdr As DoorData)
+    Public Delegate Sub DoorChangeDelegate(door As DoorData)
     Public Sub DoorChanged(door As DoorData)
         If InvokeRequired Then
             BeginInvoke(New DoorChangeDelegate(AddressOf DoorChanged), door)
@@ -440,7 +435,7 @@ Public Class frmReaderStatus
         Else
             lvColumnSorter.Order = SortOrder.Ascending
         End If
-        lstReaderStatuses.[Sort]()
+        lstReaderStatuses.Sort()
     End Sub
 
     Private Sub ViewLocationToolStripMenuItem_Click(sender As Object, e As EventArgs)
@@ -449,9 +444,9 @@ Public Class frmReaderStatus
                 ' Only the first selected reader is shown.
                 Dim item As ListViewItem = lstReaderStatuses.SelectedItems(0)
                 Dim readerName As String = item.Text
-                Dim gpsLatLange As String = item.SubItems(8).Text
-                If gpsLatLange IsNot Nothing AndAlso Not String.IsNullOrEmpty(gpsLatLange) Then
-                    ShowLocationOnGoogleMaps(readerName, gpsLatLange)
+                Dim gpsLatLng As String = item.SubItems(cGPSLocation.Index).Text
+                If gpsLatLng IsNot Nothing AndAlso Not String.IsNullOrEmpty(gpsLatLng) Then
+                    ShowLocationOnGoogleMaps(readerName, gpsLatLng)
                 Else
                     MsgBox(String.Format("No GPS Location is updated for Reader : {0},", readerName), , "Handheld Status")
                 End If
@@ -460,8 +455,8 @@ Public Class frmReaderStatus
     End Sub
     Private Sub ShowLocationOnGoogleMaps(readerName As String, latlng As String)
         Dim label As String = Uri.EscapeDataString(readerName)
-        ' Only the reader name is escaped. The GPS text goes into the URL exactly as column 8
-        ' shows it.
+        ' Only the reader name is escaped. The GPS text goes into the URL exactly as the GPS
+        ' column shows it.
         Dim locationUrl = String.Format("https://www.google.com/maps?q={0}&z=10&markers=color:red%7Clabel:{1}%7C{2}", latlng, label, latlng)
         ' On .NET Framework, Process.Start with a URL opens it through the shell, normally in the
         ' default browser.
@@ -483,20 +478,20 @@ Public Class frmReaderStatus
         If lstReaderStatuses.SelectedItems.Count = 0 Then
             Return
         End If
-        MarkReadersOfflineOnline(False)
+        SetOfflineAlarms(False)
     End Sub
     Private Sub EnableOfflineAlarmsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EnableOfflineAlarmsToolStripMenuItem.Click
         If lstReaderStatuses.SelectedItems.Count = 0 Then
             Return
         End If
-        MarkReadersOfflineOnline(True)
+        SetOfflineAlarms(True)
     End Sub
 
     ''' <summary>
     ''' True enables offline alarms and False disables them. A fresh server copy of each reader is
     ''' saved, not the Tag object from the last refresh.
     ''' </summary>
-    Private Sub MarkReadersOfflineOnline(bOnline As Boolean)
+    Private Sub SetOfflineAlarms(bEnable As Boolean)
         Dim sError As String = ""
         Dim lst As List(Of ReaderData) = m_iAPI.GetAllHandhelds(sError)
         If lst Is Nothing Then Return
@@ -504,11 +499,11 @@ Public Class frmReaderStatus
             Dim rData As ReaderData = DirectCast(lvi.Tag, ReaderData)
             Dim rUpdated As ReaderData = lst.Find(Function(x) x.id = rData.id)
             If rUpdated IsNot Nothing Then
-                rUpdated.notify_offline = bOnline
+                rUpdated.notify_offline = bEnable
                 If m_iAPI.UpdateOrCreateDataObject(rUpdated, sError) Then
-                    ' The Tag and column 6 change only when the save reports success.
+                    ' The Tag and the Notify Offline column change only when the save reports success.
                     lvi.Tag = rUpdated
-                    lvi.SubItems(6).Text = If(rUpdated.notify_offline, "Enabled", "Disabled")
+                    lvi.SubItems(cNotifyOffline.Index).Text = If(rUpdated.notify_offline, "Enabled", "Disabled")
                 Else
                     MsgBox(sError)
                 End If
