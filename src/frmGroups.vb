@@ -109,20 +109,20 @@ Public Class frmGroups
     End Function
 
     ''' <summary>
-    ''' Loads readers, timezones, zones and holidays in parallel. A failing load goes through iErr,
+    ''' Loads readers, timezones, zones and holidays in parallel. A failing load goes through onError,
     ''' which logs it and sets the result to failed. A key missing from the result leaves that
     ''' cached list as it was. Each call also appends another txtGroupName entry to
     ''' m_lstControlsToValidate.
     ''' </summary>
     Public Overrides Async Function LoadFormData(opContext As OperationContextCollection) As Task(Of ErrorResult)
-        Dim iSuccess As Boolean = True
+        Dim bSuccess As Boolean = True
         Dim sErr As String = ""
-        Dim iErr As New Action(Of Exception, String)(
+        Dim onError As New Action(Of Exception, String)(
             Sub(ex, context)
                 DatabaseLogger.AddToDatabaseLog($"Error loading group form data: {ex.Message}",
                                                 LOG_TYPE.error, LOG_SOURCE.system)
                 sErr = ex.Message
-                iSuccess = False
+                bSuccess = False
             End Sub)
 
         Try
@@ -134,7 +134,7 @@ Public Class frmGroups
                 {"Zones", Function(opId) GetListAsync(modXPEModelDataTypes.ApplicationDataTypes.zone, "", opId)},
                 {"Holidays", Function(opId) GetListAsync(modXPEModelDataTypes.ApplicationDataTypes.holiday, "", opId)}
             },
-                iErr,
+                onError,
                 "Loading group form data"
             )
             If lData IsNot Nothing Then
@@ -153,14 +153,14 @@ Public Class frmGroups
 
             End If
         Catch ex As Exception
-            iSuccess = False
+            bSuccess = False
             sErr = ex.Message
         End Try
 
 
         'At the end, assign the things that we want to validate
         m_lstControlsToValidate.Add(New KeyValuePair(Of Control, Control)(txtGroupName, lblGroupName))
-        Return New ErrorResult(iSuccess, sErr)
+        Return New ErrorResult(bSuccess, sErr)
     End Function
 
     ''' <summary>
@@ -169,7 +169,7 @@ Public Class frmGroups
     ''' trims.
     ''' </summary>
     Public Overrides Function LoadRecord(ByVal bd As BaseData, ByRef sErr As String) As Boolean
-        Dim iSuccess As Boolean = True
+        Dim bSuccess As Boolean = True
         Try
             Me.ClearFields()
             Me.m_groupData = DirectCast(bd, GroupData)
@@ -197,9 +197,9 @@ Public Class frmGroups
             Me.fillGroupHolidaysSelected()
         Catch ex As Exception
             sErr = ex.Message
-            iSuccess = False
+            bSuccess = False
         End Try
-        Return iSuccess
+        Return bSuccess
     End Function
 
     ''' <summary>
@@ -350,14 +350,14 @@ Public Class frmGroups
             Return False
         End If
 
-        Dim iSuccess As Boolean = VerifyData(m_lstControlsToValidate, sErr)
+        Dim bSuccess As Boolean = VerifyData(m_lstControlsToValidate, sErr)
 
         'Make sure it doesn't already exist
-        If iSuccess Then
-            iSuccess = VerifyDuplicate(Me.m_groupData, modXPEModelDataTypes.ApplicationDataTypes.groups, "name", Me.txtGroupName.Text, sErr)
+        If bSuccess Then
+            bSuccess = VerifyDuplicate(Me.m_groupData, modXPEModelDataTypes.ApplicationDataTypes.groups, "name", Me.txtGroupName.Text, sErr)
         End If
 
-        Return iSuccess
+        Return bSuccess
     End Function
 
     Public Overrides Function GetApplicationDataType() As modXPEModelDataTypes.ApplicationDataTypes
@@ -489,7 +489,6 @@ Public Class frmGroups
                             existing.timezone_id = tz.ID
                             sDisplay &= " (" & tz.Value & ")"
                         End If
-                        existing.group_id = Me.m_ID
                         Me.lstGroupsZonesSelected.Items.Add(New ItemWithIDAndBaseData(sDisplay, -1, existing))
                         Me.m_lstGroupZonesSelected.Add(existing)
                         Me.m_lstGroupDependencies.Add(existing)
@@ -634,12 +633,12 @@ Public Class frmGroups
     Private Sub btnGroupsZonesSelectAll_Click(sender As Object, e As EventArgs) Handles btnGroupsZonesSelectAll.Click
         Try
             For Each zone As ListItemWithID In Me.lstGroupsZonesNotSelected.Items
-                Dim existing As New GroupZoneData()
-                existing.group_id = Me.m_ID
-                existing.zone_id = zone.ID
-                Me.lstGroupsZonesSelected.Items.Add(New ItemWithIDAndBaseData(zone.Value, -1, existing))
-                Me.m_lstGroupZonesSelected.Add(existing)
-                m_lstGroupDependencies.Add(existing)
+                Dim gZone As New GroupZoneData()
+                gZone.group_id = Me.m_ID
+                gZone.zone_id = zone.ID
+                Me.lstGroupsZonesSelected.Items.Add(New ItemWithIDAndBaseData(zone.Value, -1, gZone))
+                Me.m_lstGroupZonesSelected.Add(gZone)
+                m_lstGroupDependencies.Add(gZone)
             Next
             Me.lstGroupsZonesNotSelected.Items.Clear()
             Me.RecordIsDirtySub()
