@@ -29,8 +29,7 @@ Public Class frmHolidays
     Public Overrides Async Function LoadFormData(opContext As OperationContextCollection) As Task(Of ErrorResult)
         ' Adds the name box to the list that VerifyData checks at the end of VerifyGoodData.
         m_lstControlsToValidate.Add(New KeyValuePair(Of Control, Control)(txtHldName, lblName))
-        Dim err As New ErrorResult()
-        Return err
+        Return New ErrorResult()
     End Function
     Public Overrides Function LoadRecord(bd As BaseData, ByRef sErr As String) As Boolean
         Dim ret As Boolean = True

@@ -41,7 +41,7 @@ Partial Class frmZones
         Me.StartZone = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.EndZone = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.EntryReader = New System.Windows.Forms.DataGridViewTextBoxColumn()
-        Me.ExternalReader = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.ExitReader = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.pnlZones.SuspendLayout()
         CType(Me.nudMaxOccupancy, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.dgvZoneDoors, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -141,7 +141,7 @@ Partial Class frmZones
         resources.ApplyResources(Me.dgvZoneDoors, "dgvZoneDoors")
         Me.dgvZoneDoors.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
         Me.dgvZoneDoors.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
-        Me.dgvZoneDoors.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DoorName, Me.StartZone, Me.EndZone, Me.EntryReader, Me.ExternalReader})
+        Me.dgvZoneDoors.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DoorName, Me.StartZone, Me.EndZone, Me.EntryReader, Me.ExitReader})
         Me.dgvZoneDoors.EditMode = System.Windows.Forms.DataGridViewEditMode.EditProgrammatically
         Me.dgvZoneDoors.Name = "dgvZoneDoors"
         '
@@ -165,10 +165,10 @@ Partial Class frmZones
         resources.ApplyResources(Me.EntryReader, "EntryReader")
         Me.EntryReader.Name = "EntryReader"
         '
-        'ExternalReader
+        'ExitReader
         '
-        resources.ApplyResources(Me.ExternalReader, "ExternalReader")
-        Me.ExternalReader.Name = "ExternalReader"
+        resources.ApplyResources(Me.ExitReader, "ExitReader")
+        Me.ExitReader.Name = "ExitReader"
         '
         'frmZones
         '
@@ -198,7 +198,7 @@ Partial Class frmZones
     Friend WithEvents StartZone As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents EndZone As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents EntryReader As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents ExternalReader As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ExitReader As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents chkZoneIsGlobal As System.Windows.Forms.CheckBox
     Friend WithEvents chkMaxOccupancy As CheckBox
     Friend WithEvents nudMaxOccupancy As NumericUpDown

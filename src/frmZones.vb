@@ -155,26 +155,26 @@ Public Class frmZones
             m_lstDoors = GetList(modXPEModelDataTypes.ApplicationDataTypes.Door, sCrit, "", "")
             dgvZoneDoors.Rows.Clear()
 
-            For Each dwBD As DoorData In m_lstDoors
+            For Each door As DoorData In m_lstDoors
                 ' find door information that references this zone_1_id 
-                Dim zNum As ZoneData = DirectCast(m_lstZones?.Find(Function(zn As ZoneData) zn.id = dwBD.zone_1_id), ZoneData)
-                If zNum IsNot Nothing Then dwBD.zone_start_name = zNum.name
+                Dim startZone As ZoneData = DirectCast(m_lstZones?.Find(Function(zn As ZoneData) zn.id = door.zone_1_id), ZoneData)
+                If startZone IsNot Nothing Then door.zone_start_name = startZone.name
 
                 ' find door information that references this zone_2_id
-                Dim zNum2 As ZoneData = DirectCast(m_lstZones?.Find(Function(zn As ZoneData) zn.id = dwBD.zone_2_id), ZoneData)
-                If zNum2 IsNot Nothing Then dwBD.zone_end_name = zNum2.name
+                Dim endZone As ZoneData = DirectCast(m_lstZones?.Find(Function(zn As ZoneData) zn.id = door.zone_2_id), ZoneData)
+                If endZone IsNot Nothing Then door.zone_end_name = endZone.name
 
                 ' If the reader list failed to load, the reader names keep whatever the door
                 ' record already held.
                 If m_lstReaders IsNot Nothing Then
-                    Dim rNum As ReaderData = DirectCast(m_lstReaders.Find(Function(r As ReaderData) r.id = dwBD.external_entry_reader_id), ReaderData)
-                    If rNum IsNot Nothing Then dwBD.external_entry_reader_name = rNum.name
+                    Dim entryReader As ReaderData = DirectCast(m_lstReaders.Find(Function(r As ReaderData) r.id = door.external_entry_reader_id), ReaderData)
+                    If entryReader IsNot Nothing Then door.external_entry_reader_name = entryReader.name
 
-                    Dim rNum2 As ReaderData = DirectCast(m_lstReaders.Find(Function(r As ReaderData) r.id = dwBD.external_exit_reader_id), ReaderData)
-                    If rNum2 IsNot Nothing Then dwBD.external_exit_reader_name = rNum2.name
+                    Dim exitReader As ReaderData = DirectCast(m_lstReaders.Find(Function(r As ReaderData) r.id = door.external_exit_reader_id), ReaderData)
+                    If exitReader IsNot Nothing Then door.external_exit_reader_name = exitReader.name
                 End If
 
-                Dim row As String() = {dwBD.name, dwBD.zone_start_name, dwBD.zone_end_name, dwBD.external_entry_reader_name, dwBD.external_exit_reader_name}
+                Dim row As String() = {door.name, door.zone_start_name, door.zone_end_name, door.external_entry_reader_name, door.external_exit_reader_name}
                 dgvZoneDoors.Rows.Add(row)
             Next
         Catch ex As Exception
@@ -212,10 +212,9 @@ Public Class frmZones
     Public Overrides Function VerifyGoodData(ByRef sErr As String) As Boolean
         Dim bIsGood As Boolean = True
 
-        Dim lt As String = "Zones"
         ' Only the length check returns early. The duplicate, empty and quote checks all run, and
         ' a later failure overwrites sErr.
-        If Not VerifyNameLength(lt, txtZoneName, sErr, 255) Then Return False
+        If Not VerifyNameLength("Zones", txtZoneName, sErr, 255) Then Return False
 
         If bIsGood Then
             bIsGood = VerifyDuplicate(m_zoneData, Ralvaria.Models.modXPEModelDataTypes.ApplicationDataTypes.Zone, "name", txtZoneName.Text, sErr)

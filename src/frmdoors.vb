@@ -280,7 +280,6 @@ Public Class frmDoors
             ' radius.
             obj.gps_radius = Convert.ToInt32(nudDoorGPSRadius.Value)
         Catch ex As Exception
-            Dim s As String = "Exception in Door record saving " & ex.Message
         End Try
 
         Return obj
@@ -290,12 +289,11 @@ Public Class frmDoors
     Public Overrides Function VerifyGoodData(ByRef sErr As String) As Boolean
 
         Dim bGood As Boolean = True
-        Dim sContext As String = "Door"
         Dim sCriteria As String
 
         ' The name is checked for length (255 max) before the required-control and duplicate
         ' checks, and each failure returns at once.
-        If Not VerifyNameLength(sContext, txtDoorName, sErr, 255) Then
+        If Not VerifyNameLength("Door", txtDoorName, sErr, 255) Then
             Return False
         End If
 
