@@ -118,11 +118,11 @@ Friend NotInheritable Class EditorKit
     End Sub
 End Class
 
-''' <summary>The common editor's jobs E1-E4, driving real record forms.</summary>
+''' <summary>The common editor, driving real record forms.</summary>
 Public Class EditorTests
 
     <Fact>
-    Public Sub E1_OpeningListsTheRecordsOfTheTypeAndTheFilterNarrowsThemThroughTheFormsFields()
+    Public Sub OpeningListsTheRecordsOfTheTypeAndTheFilterNarrowsThemThroughTheFormsFields()
         EditorKit.Run(Sub(k)
                           k.Add(New HolidayData With {.name = "New Year", .description = "first day"})
                           k.Add(New HolidayData With {.name = "Labour Day", .description = "for workers"})
@@ -144,7 +144,7 @@ Public Class EditorTests
     End Sub
 
     <Fact>
-    Public Sub E2_AddNewClearsTheFormAndSaveStoresIt_AnEmptyNameShowsTheMessageAndStoresNothing()
+    Public Sub AddNewClearsTheFormAndSaveStoresIt_AnEmptyNameShowsTheMessageAndStoresNothing()
         EditorKit.Run(Sub(k)
                           Dim frm = k.Open(Function(ed) New frmVehicleTypes(k.Server, ed, Nothing))
                           frm.txtName.Text = "Van"
@@ -162,7 +162,7 @@ Public Class EditorTests
     End Sub
 
     <Fact>
-    Public Sub E3_SelectingARecordLoadsItAndAChangeMarksItDirtyAndIsStored()
+    Public Sub SelectingARecordLoadsItAndAChangeMarksItDirtyAndIsStored()
         EditorKit.Run(Sub(k)
                           Dim xmas = k.Add(New HolidayData With {.name = "Xmas", .start_date = #12/25/2025#, .end_date = #12/26/2025#})
                           Dim frm = k.Open(Function(ed) New frmHolidays(k.Server, ed, Nothing))
@@ -199,7 +199,7 @@ Public Class EditorTests
     End Class
 
     <Fact>
-    Public Sub E4_DeleteAndRestoreThroughTheButtonUnlessTheFormRefuses()
+    Public Sub DeleteAndRestoreThroughTheButtonUnlessTheFormRefuses()
         EditorKit.Run(Sub(k)
                           Dim bus = k.Add(New VehicleTypeData With {.name = "Bus"})
                           k.Add(New VehicleTypeData With {.name = "Car"})

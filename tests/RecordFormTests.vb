@@ -3,7 +3,7 @@ Imports Ralvaria.Models
 Imports XPressEntry
 
 ''' <summary>
-''' The record forms' jobs, each through the form as the common editor joins it, results read back
+''' The record forms, each through the form as the common editor joins it, results read back
 ''' from the data file; then their rules and error paths.
 ''' </summary>
 Public Class RecordFormTests

@@ -5,7 +5,7 @@ Imports Ralvaria.Authentication
 Imports Ralvaria.Models
 Imports XPressEntry
 
-''' <summary>The Users jobs: the common editor drives a real frmUsers on a data file of its own; results are read back from the file.</summary>
+''' <summary>frmUsers: the common editor drives a real frmUsers on a data file of its own; results are read back from the file.</summary>
 Public Class UsersTests
     Implements IDisposable
 
