@@ -59,7 +59,7 @@ Public Interface iCRUDInterface
     ''' <summary>
     ''' This post-save function is used to set subforms.
     ''' </summary>
-    sub PostSave()
+    Sub PostSave()
 
     ''' <summary>
     ''' This function forces focus to the form's first field.
